@@ -209,6 +209,7 @@ Public Class clsWriteBinFile
       oWriter.Write(aBuffer, 0, 256)
       oWriter.Close()
       oFileWriter.Close()
+      Return True
     Catch ex As System.Exception
       MsgBox("Write bin file error:" & ex.Message)
     End Try

@@ -1,0 +1,40 @@
+Imports System.IO
+Imports Calvirix.Util.LicFile
+Imports Microsoft.Win32
+
+Public Class LicenseTests
+    <Fact>
+    Sub LicenseFileRoundTripsAndAChangedOneIsRefused()
+        Dim sFile As String = Path.GetTempFileName()
+        CLicCodec.WriteLicense(sFile, "Sample Product", "id=1;customer=Sample Buyer")
+        Dim sProduct As String = "", sBuyer As String = "", sError As String = "x"
+        CLicCodec.ReadLicense(sFile, sProduct, sBuyer, sError)
+        Assert.Equal({"Sample Product", "id=1;customer=Sample Buyer", ""}, {sProduct, sBuyer, sError})
+
+        Dim aLines() As String = File.ReadAllLines(sFile)
+        aLines(11) = aLines(11).Substring(0, 10) & If(aLines(11)(10) = "0"c, "1", "0") & aLines(11).Substring(11)
+        File.WriteAllLines(sFile, aLines)
+        CLicCodec.ReadLicense(sFile, sProduct, sBuyer, sError)
+        Assert.Equal("Invalid license file:" & sFile, sError)
+        CLicCodec.ReadLicense(sFile & ".none", sProduct, sBuyer, sError)
+        Assert.Equal("License file " & sFile & ".none does not exists.", sError)
+    End Sub
+
+    <Fact>
+    Sub LicenseInfoWithoutALicenseFileGivesTheEvaluationText()
+        Dim sProduct As String = "", sBuyer As String = "", sError As String = ""
+        CLicense.LicenseInfo(sProduct, sBuyer, sError)
+        Assert.Equal({"Product by Sample Vendor, Inc", "Evaluation Softare", "No license file found."}, {sProduct, sBuyer, sError})
+    End Sub
+
+    <Fact>
+    Sub TrialCountsDownOneRunAtATime()
+        Dim sProgram As String = "SampleTrial" & Guid.NewGuid.ToString("N")
+        Try
+            Assert.Equal(29, CTrial.Left(sProgram))
+            Assert.Equal(28, CTrial.Left(sProgram))
+        Finally
+            Registry.CurrentUser.DeleteSubKeyTree("Software\" & sProgram & "hxsyuz")
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,49 @@
+Imports System.IO
+
+''' <summary>
+''' Finds the shipped definitions and demo document from the test assembly's folder, and builds
+''' the schema and document trees the way FDoc does.
+''' </summary>
+Module Repo
+    Function RepoFile(ByVal sRelative As String) As String
+        Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(sDir, "002_CalvirixEdiBinFile"))
+            sDir = Path.GetDirectoryName(sDir.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        Return Path.Combine(sDir, sRelative)
+    End Function
+
+    Function DefFolder() As String
+        Return RepoFile("002_CalvirixEdiBinFile/defs")
+    End Function
+
+    Function DemoFile() As String
+        Return RepoFile("003_HipaaViewer/src/Demo HIPAA Messages/Claim837P.edi")
+    End Function
+
+    Function TempFile(ByVal sText As String) As String
+        Dim sFile As String = Path.GetTempFileName()
+        File.WriteAllText(sFile, sText)
+        Return sFile
+    End Function
+
+    Function SchemaTree(ByVal tvS As TreeView) As clsNodeS
+        Return clsTreeS.BuildSchemaTree(tvS, File.ReadAllText(Path.Combine(DefFolder(), "837P.TXT")), "837P")
+    End Function
+
+    Function DocTree(ByVal tvD As TreeView, ByVal sFile As String, ByRef sError As String) As clsNodeD
+        Return New clsTreeD().Build(tvD, sFile, SchemaTree(New TreeView), AscW("*"c), AscW("~"c), AscW(":"c), sError)
+    End Function
+
+    ''' <summary>
+    ''' Depth first, the first node whose text starts with sText.
+    ''' </summary>
+    Function Find(ByVal nd As TreeNode, ByVal sText As String) As TreeNode
+        If nd.Text.StartsWith(sText) Then Return nd
+        For Each ndChild As TreeNode In nd.Nodes
+            Dim ndFound As TreeNode = Find(ndChild, sText)
+            If ndFound IsNot Nothing Then Return ndFound
+        Next
+        Return Nothing
+    End Function
+End Module
