@@ -18,7 +18,7 @@ Module Repo
     End Function
 
     Function DemoFile() As String
-        Return RepoFile("003_HipaaViewer/src/Demo HIPAA Messages/Claim837P.edi")
+        Return RepoFile("003_HipaaViewer/src/Demo HIPAA Messages/Claim837P.txt")
     End Function
 
     Function TempFile(ByVal sText As String) As String

@@ -5,7 +5,7 @@
 Public Class clsCheckEdiFile
     Private Const mnBUFFER_SIZE As Integer = 256
     Private Const msDelimiters As String = "*+~|{}"
-    Private Const msSelimiters As String = "~'@"
+    Private Const msSelimiters As String = "~'@" & ChrW(&H15)
 
     ''' <summary>
     ''' The separators come back as character codes. Any failure is told only by a non-empty sMsg.

@@ -46,7 +46,7 @@ Class clsTrace
         Try
             ' Timer is the number of seconds since midnight. Write errors are swallowed so tracing
             ' never stops parsing.
-            moFile.WriteLine(Timer & " " & sMsg)
+            moFile.WriteLine(DateAndTime.Timer & " " & sMsg)
         Catch ex As Exception
         End Try
 	End Sub
@@ -56,7 +56,7 @@ Class clsTrace
 			Exit Sub
 		End If
         Try
-            moFile.WriteLine(Timer & " " & sMsg)
+            moFile.WriteLine(DateAndTime.Timer & " " & sMsg)
             If ndDoc Is Nothing Then
                 moFile.WriteLine(vbTab & "Doc node is NULL")
             Else

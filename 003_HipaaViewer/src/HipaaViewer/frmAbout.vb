@@ -27,9 +27,7 @@ Public Class frmAbout
     End Sub
 
     Private Sub frmAbout_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim o As frmOptions = goMainWin.moOptions
-
-        Me.Text = o.sAppName + "  " + o.sAppVersion
+        Me.Text = My.Application.Info.ProductName + "  " + My.Application.Info.Version.ToString(2)
         Me.lblProduct.Text = Me.Text()
         ' The licensee text comes from the shared schema object rather than from the options.
         Me.lblLicense.Text = goSchema.License

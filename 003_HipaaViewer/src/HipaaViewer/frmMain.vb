@@ -91,7 +91,7 @@ Public Class frmMain
         Dim sEdi As String
         sEdi = DocFile()
         If sEdi.Length > 0 Then
-            Dim oSchema As New frmSchema
+            Dim oSchema As New FOpenSchema
             Dim oDoc As frmDocument
             Dim sSch As String
             Dim pt As Point

@@ -260,9 +260,9 @@ Public Class FDoc
         lvS.Items.Clear()
 
         Select Case ndS.SnodeType
-            Case SDNode.clsSegSys
+            Case SDNode.System
                 Select Case ndS.SnodeSystemType
-                    Case SDNodeSystem.olSTsegName
+                    Case SDNodeSystem.LS
                         Dim oLvi As ListViewItem
                         Dim oPath As clsNodeS = ndS
                         oLvi = New ListViewItem("1")
@@ -274,7 +274,7 @@ Public Class FDoc
                         lvS.Items.Add(oLvi)
                     Case Else
                 End Select
-            Case SDNode.clsSegSub
+            Case SDNode.Segment
                 ' Rows are numbered from 1 to match element positions within the segment.
                 Dim inx As Integer = 1
                 Dim ofs As clsNodeS = ndS.FirstNode

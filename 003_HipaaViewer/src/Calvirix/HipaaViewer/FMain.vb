@@ -254,7 +254,7 @@ Public Class FMain
 
     Private Sub mnuHelpAbout_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuHelpAbout.Click
         'Show About form
-        Dim loFrm As New FAbout
+        Dim loFrm As New Global.HipaaViewer.frmAbout
         loFrm.ShowDialog()
     End Sub
 #End Region
@@ -373,8 +373,8 @@ Public Class FMain
             gfInfo("Error:" & sMsg)
             Return ""
         End If
-        sDelimiter = Chr(nSelimiter)
-        sSelimiter = Chr(nDelimiter)
+        sDelimiter = Chr(nDelimiter)
+        sSelimiter = Chr(nSelimiter)
         sCelimiter = Chr(nCelimiter)
         Return sFile
     End Function

@@ -94,9 +94,9 @@ Public Class clsHL
             Return nodHL
         End If
 
-        ' Depth first, the first segment group of system type Root is taken as the HL container.
-        If ndRoot.DNodeType = Edi.BinFile.SDNode.SegGroup Then
-            If ndRoot.DNodeSysType = Edi.BinFile.SDNodeSystem.Root Then
+        ' Depth first, the first system node of type HLS is taken as the HL container.
+        If ndRoot.DNodeType = Edi.BinFile.SDNode.System Then
+            If ndRoot.DNodeSysType = Edi.BinFile.SDNodeSystem.HLS Then
                 nodHL = ndRoot 'first root
                 Return nodHL
             End If
@@ -299,11 +299,11 @@ Public Class clsHL
     'set icon for row 1
     Private Sub SetNodeIcon(ByVal nd As TreeNode)
         If nd.IsExpanded = True Then
-            ndRoot.ImageKey = "open"
-            ndRoot.SelectedImageKey = "open"
+            nd.ImageKey = "open"
+            nd.SelectedImageKey = "open"
         Else
-            ndRoot.ImageKey = "closed"
-            ndRoot.SelectedImageKey = "closed"
+            nd.ImageKey = "closed"
+            nd.SelectedImageKey = "closed"
         End If
     End Sub
 
