@@ -1,0 +1,135 @@
+Imports System.IO
+Imports System.Drawing.Printing
+Imports Calvirix.HipaaViewer
+
+Public Class DocumentWindowTests
+    Private Function Rows(ByVal lv As ListView) As String()
+        Return lv.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))).ToArray
+    End Function
+
+    <Fact>
+    Sub SelectedNodeHighlightsItsSchemaNodeAndFillsTheTabs()
+        Dim fm As FMain = NewMain()
+        Try
+            Dim fd As FDoc = OpenDoc(fm, DemoFile())
+            Dim ndBht As clsNodeD = CType(Find(fd.tvD.Nodes(0), "BHT"), clsNodeD)
+            fd.tvD.SelectedNode = ndBht
+            Assert.Equal(0, fd.tb.SelectedIndex)
+            Assert.Equal(Color.Yellow, ndBht.DnodeSchema.BackColor)
+
+            fd.tvD.SelectedNode = Find(Find(fd.tvD.Nodes(0), "CLM"), "11:B:1")
+            Assert.Equal(1, fd.tb.SelectedIndex)
+            Assert.Equal({"1|11|Place of Service Code|R|AN|1|2", "2|B|Facility Code Qualifier|R|ID|1|2", "3|1|Claim Frequency Type Code|R|ID|1|1"}, Rows(fd.lvCDe))
+
+            fd.tvD.SelectedNode = Find(fd.tvD.Nodes(0), "DMG")
+            fd.tb.SelectedIndex = 2
+            Assert.Equal("1|Date Time Period Format Qualifier|Required|EdiIdentifier|2|3", Rows(fd.lvS)(0))
+            Assert.Equal(3, fd.lvS.Items.Count)
+            fd.tvD.SelectedNode = Find(fd.tvD.Nodes(0), "Subscriber Name")
+            fd.tb.SelectedIndex = 2
+            Assert.Equal({"1|Subscriber Name (2010BA)|Unknown|IL|0|0"}, Rows(fd.lvS))
+
+            fd.tb.SelectedIndex = 3
+            Dim ndTop As TreeNode = fd.tvH.Nodes(0)
+            Assert.Equal("Hierarchical Level", ndTop.Text)
+            Assert.Equal("(SAMPLE FAMILY CLINIC) Billing Provider Hierarchical Level", ndTop.Nodes(0).Text)
+            Assert.Equal("(JANE DOE) Subscriber Hierarchical Level", ndTop.Nodes(0).Nodes(0).Text)
+            Assert.Equal("open", ndTop.Nodes(0).ImageKey)
+        Finally
+            fm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Sub HlTreeRenumbersDuplicateIdsAndPlacesOrphansAtTheTop()
+        Dim fm As FMain = NewMain()
+        Try
+            Dim fd As FDoc = OpenDoc(fm, TempFile(File.ReadAllText(DemoFile()).Replace("HL*2*1*22*0~", "HL*1*7*22*0~")))
+            Answer(Sub() fd.tb.SelectedIndex = 3, Click("Yes"), Ok)
+            Assert.StartsWith("Duplicate HL id #:1", Messages(0))
+            Assert.StartsWith("There are node(s) with unknown parent.", Messages(1))
+            Dim ndTop As TreeNode = fd.tvH.Nodes(0)
+            Assert.Equal(2, ndTop.Nodes.Count)
+            Assert.Equal("2**22*0", ndTop.Nodes(1).Tag)
+            Assert.Equal("(JANE DOE) Subscriber Hierarchical Level", ndTop.Nodes(1).Text)
+        Finally
+            fm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Sub DocumentTreeTextIsPrintedAndPreviewed()
+        Dim fm As FMain = NewMain()
+        Try
+            Dim fd As FDoc = OpenDoc(fm, DemoFile())
+            Dim sText As String = fd.PrintDocument()
+            Assert.StartsWith("  Interchange Control [Loop 0001 Interchange Control]" & vbCrLf & "    ISA [ISA Interchange Control Header]" & vbCrLf & "      00 [01 Authorization Information Qualifier]" & vbCrLf, sText)
+            Assert.EndsWith("    IEA [IEA Interchange Control Trailer]" & vbCrLf & "      1 [01 Number of Included Functional Groups]" & vbCrLf & "      000000101 [02 Interchange Control Number]" & vbCrLf, sText)
+
+            Dim nPages As Integer = 0
+            AddHandler fm.moPrintDocument.PrintPage, Sub() nPages += 1
+            Answer(Sub() fm.mnuFilePrintPreview.PerformClick(), Sub(f) f.Close())
+            Assert.Empty(Messages)
+            Assert.True(nPages > 1)
+        Finally
+            fm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Sub OptionsAreSavedAndAppliedToOpenWindows()
+        Dim fm As FMain = NewMain()
+        Dim oApplied As Color
+        Try
+            Dim fd As FDoc = OpenDoc(fm, DemoFile())
+            Answer(Sub() fm.mnuViewOptions.PerformClick(),
+                   Sub(f)
+                       Dim fo As frmOptions = CType(f, frmOptions)
+                       fo.txtFileExt.Text = "edi"
+                       fo.chkExpandST.Checked = False
+                       fo.picDocBack.BackColor = Color.Azure
+                       fo.cmdApply.PerformClick()
+                       oApplied = fd.tvD.BackColor
+                       fo.picSmaBack.BackColor = Color.Beige
+                       fo.txtSmaFont.Font = New Font(FontFamily.GenericMonospace, 12)
+                       fo.cmdOk.PerformClick()
+                   End Sub)
+            Assert.Equal(Color.Azure, oApplied)
+            Assert.Equal(Color.Beige, fd.tvS.BackColor)
+            Assert.Equal(12, fd.tvS.Font.Size)
+            Assert.Equal("edi", Global.My.MySettings.Default.ediFileExt)
+            Assert.False(Find(OpenDoc(fm, DemoFile()).tvD.Nodes(0), "Transaction Set").IsExpanded)
+
+            Answer(Sub() fm.mnuViewOptions.PerformClick(),
+                   Sub(f)
+                       CType(f, frmOptions).tc.SelectedTab = CType(f, frmOptions).tpColor
+                       CType(f, frmOptions).cmdColorDefault.PerformClick()
+                       CType(f, frmOptions).cmdOk.PerformClick()
+                   End Sub)
+            Assert.Equal(Color.White, fd.tvS.BackColor)
+        Finally
+            fm.Close()
+            Global.My.MySettings.Default.Reset()
+        End Try
+    End Sub
+
+    <Fact>
+    Sub CodesetLookupStartsTheProgramTheSettingNames()
+        Dim sScript As String = TempFile("#!/bin/sh" & vbLf & "touch ""$0.ran""" & vbLf)
+        Process.Start("chmod", "+x " & sScript).WaitForExit()
+        Dim fm As FMain = NewMain()
+        Try
+            Global.My.MySettings.Default.CodeLookupProgram = sScript
+            Answer(Sub() fm.mnuViewCodesetLookup.PerformClick())
+            Dim nWait As Integer = 0
+            Do Until File.Exists(sScript & ".ran") OrElse nWait > 50
+                Threading.Thread.Sleep(100)
+                nWait += 1
+            Loop
+            Assert.True(File.Exists(sScript & ".ran"))
+        Finally
+            fm.Close()
+            Global.My.MySettings.Default.Reset()
+        End Try
+    End Sub
+End Class
