@@ -32,6 +32,35 @@ Public Class BinFileTests
     End Sub
 
     <Fact>
+    Sub SecondBinAddsItsTemplatesAndCanBeRemovedButTheFirstCannot()
+        Dim sDir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
+        Directory.CreateDirectory(sDir)
+        File.WriteAllText(Path.Combine(sDir, "OTHER.TXT"), msDefinition.Replace("837 Health Care Claim: Professional", "Other claim"))
+        Dim oWriter As New clsWriteBinFile
+        oWriter.WorkingDirectory = sDir
+        oWriter.AddDoc("OTHER.TXT")
+        Dim sOther As String = Path.Combine(sDir, "other.bin")
+        Assert.True(oWriter.CreateBinFile(sOther))
+        clsReadBinFiles.CompressFile(sOther)
+
+        Dim oReader As New clsReadBinFiles
+        Dim sFirst As String = WriteBin()
+        clsReadBinFiles.CompressFile(sFirst)
+        Assert.True(oReader.AddBinFile(sFirst))
+        Dim sSystem As String = CStr(oReader.GetBinFiles()("K1"))
+        Assert.True(oReader.AddBinFile(sOther))
+        Assert.Equal(2, oReader.GetTemplates("TXT").Count)
+        Dim sSecond As String = oReader.GetBinFiles().Values.Cast(Of String).Single(Function(s) s <> sSystem)
+
+        Assert.True(oReader.RemoveBinFile(sSecond))
+        Assert.Equal("837P.TXT", oReader.GetTemplates("TXT")("T1"))
+        Dim bRemoved As Boolean = True
+        Answer(Sub() bRemoved = oReader.RemoveBinFile(sSystem), Ok)
+        Assert.False(bRemoved)
+        Assert.Equal("You can not remove the default template file:" & sSystem, Messages.Single)
+    End Sub
+
+    <Fact>
     Sub OlderApiReadsAnUncompressedBinLineByLine()
         Dim oReader As New clsReadBinFiles
         Assert.True(oReader.OpenBinFile(WriteBin()))
