@@ -96,6 +96,18 @@ Public Class TreeTests
     End Sub
 
     <Fact>
+    Sub GroupWithTwoTransactionSetsGivesTwoTransactionSetNodes()
+        Dim sDemo As String = File.ReadAllText(DemoFile())
+        Dim sSet As String = sDemo.Substring(sDemo.IndexOf("ST*"), sDemo.IndexOf("GE*") - sDemo.IndexOf("ST*"))
+        Dim sFile As String = TempFile(sDemo.Replace(sSet, sSet & sSet.Replace("*0001", "*0002")).Replace("GE*1*", "GE*2*"))
+        Dim sError As String = "x"
+        Dim ndGroup As TreeNode = Find(DocTree(New TreeView, sFile, sError), "Functional Group")
+        Assert.Equal("", sError)
+        Dim aSets = ndGroup.Nodes.Cast(Of TreeNode).Where(Function(nd) nd.Text = "Transaction Set").ToArray
+        Assert.Equal({"0001", "0002"}, aSets.Select(Function(nd) nd.FirstNode.Nodes(1).Text))
+    End Sub
+
+    <Fact>
     Sub IsEdiFileFindsTheSeparatorsOrSaysWhyNot()
         Dim nD, nS, nC As Integer
         Dim sMsg As String = "x"
