@@ -58,19 +58,35 @@ Public Class DocumentWindowTests
     End Sub
 
     <Fact>
-    Sub DocumentTreeTextIsPrintedAndPreviewed()
+    Sub TreeTextIsPrintedAfterAPreviewAndPreviewedAfterAPrint()
+        Dim sPdfDir As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        Dim nPdfs As Func(Of Integer) = Function() If(Directory.Exists(sPdfDir), Directory.GetFiles(sPdfDir, "*.pdf").Length, 0)
+        Dim nBefore As Integer = nPdfs()
         Dim fm As FMain = NewMain()
         Try
-            Dim fd As FDoc = OpenDoc(fm, DemoFile())
-            Dim sText As String = fd.PrintDocument()
+            Dim sText As String = OpenDoc(fm, DemoFile()).PrintDocument()
             Assert.StartsWith("  Interchange Control [Loop 0001 Interchange Control]" & vbCrLf & "    ISA [ISA Interchange Control Header]" & vbCrLf & "      00 [01 Authorization Information Qualifier]" & vbCrLf, sText)
             Assert.EndsWith("    IEA [IEA Interchange Control Trailer]" & vbCrLf & "      1 [01 Number of Included Functional Groups]" & vbCrLf & "      000000101 [02 Interchange Control Number]" & vbCrLf, sText)
 
-            Dim nPages As Integer = 0
-            AddHandler fm.moPrintDocument.PrintPage, Sub() nPages += 1
+            Dim nPreviewed, nPrinted As Integer
+            AddHandler fm.moPrintDocument.PrintPage, Sub()
+                                                         If fm.moPrintDocument.PrintController.IsPreview Then nPreviewed += 1 Else nPrinted += 1
+                                                     End Sub
             Answer(Sub() fm.mnuFilePrintPreview.PerformClick(), Sub(f) f.Close())
-            Assert.Empty(Messages)
+            Dim nPages As Integer = nPreviewed
             Assert.True(nPages > 1)
+            Answer(Sub() fm.mnuFilePrint.PerformClick(), Ok)
+            Assert.Equal({nPages, nPages}, {nPreviewed, nPrinted})
+            Dim nWait As Integer = 0
+            Do Until nPdfs() > nBefore OrElse nWait > 300
+                Threading.Thread.Sleep(100)
+                nWait += 1
+            Loop
+            Assert.Equal(nBefore + 1, nPdfs())
+
+            Answer(Sub() fm.mnuFilePrintPreview.PerformClick(), Sub(f) f.Close())
+            Assert.Equal({2 * nPages, nPages}, {nPreviewed, nPrinted})
+            Assert.Empty(Messages)
         Finally
             fm.Close()
         End Try
@@ -88,6 +104,8 @@ Public Class DocumentWindowTests
                        fo.txtFileExt.Text = "edi"
                        fo.chkExpandST.Checked = False
                        fo.picDocBack.BackColor = Color.Azure
+                       fo.picDocColor.BackColor = Color.Orange
+                       fo.picSmaColor.BackColor = Color.Pink
                        fo.cmdApply.PerformClick()
                        oApplied = fd.tvD.BackColor
                        fo.picSmaBack.BackColor = Color.Beige
@@ -96,6 +114,11 @@ Public Class DocumentWindowTests
                    End Sub)
             Assert.Equal(Color.Azure, oApplied)
             Assert.Equal(Color.Beige, fd.tvS.BackColor)
+            Dim ndBht As clsNodeD = CType(Find(fd.tvD.Nodes(0), "BHT"), clsNodeD)
+            fd.tvD.SelectedNode = ndBht
+            Assert.Equal({Color.Orange, Color.Pink}, {ndBht.BackColor, ndBht.DnodeSchema.BackColor})
+            fd.tvD.SelectedNode = ndBht.NextNode
+            Assert.Equal({Color.Azure, Color.Beige}, {ndBht.BackColor, ndBht.DnodeSchema.BackColor})
             Assert.Equal(12, fd.tvS.Font.Size)
             Assert.Equal("edi", Global.My.MySettings.Default.ediFileExt)
             Assert.False(Find(OpenDoc(fm, DemoFile()).tvD.Nodes(0), "Transaction Set").IsExpanded)

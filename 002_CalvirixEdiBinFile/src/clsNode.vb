@@ -723,6 +723,14 @@ Public Class clsTreeView
         moActiveSmaColor = Color.Yellow
     End Sub
 
+    'highlight colours, and the pane colours that a cleared node takes back
+    Public Sub SetColors(ByVal oActiveDoc As Color, ByVal oNormalDoc As Color, ByVal oActiveSma As Color, ByVal oNormalSma As Color)
+        moActiveDocColor = oActiveDoc
+        moNormalDocColor = oNormalDoc
+        moActiveSmaColor = oActiveSma
+        moNormalSmaColor = oNormalSma
+    End Sub
+
 
     Public ReadOnly Property ActiveDocNode() As clsNodeD
         Get

@@ -402,6 +402,7 @@ Public Class FDoc
 
         lvS.Font = moSnodeFont
         tvH.Font = moSnodeFont
+        moTreeView.SetColors(moDnodeColor, moDnodeBackColor, moSnodeColor, moSnodeBackColor)
 
 
         UpdateDocumentPane()

@@ -456,7 +456,9 @@ Public Class FMain
         loFile = CType(Me.ActiveMdiChild, FDoc)
         If loFile Is Nothing Then Exit Sub
 
-
+        ' A preview leaves its own controller on the document; the next print or preview needs
+        ' the document's own one back.
+        Dim loController As PrintController = moPrintDocument.PrintController
         Try
             If bPreview Then
                 Dim loPvDlg As New PrintPreviewDialog
@@ -482,6 +484,8 @@ Public Class FMain
             End With
         Catch loError As Exception
             gfWarning("Print error:" & loError.Message)
+        Finally
+            moPrintDocument.PrintController = loController
         End Try
     End Sub
 
