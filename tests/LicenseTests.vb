@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 Imports Calvirix.Util.LicFile
 Imports Microsoft.Win32
 
@@ -28,13 +29,27 @@ Public Class LicenseTests
     End Sub
 
     <Fact>
-    Sub TrialCountsDownOneRunAtATime()
+    Sub TrialCountsDownOneRunAtATimeAndStopsAtNone()
         Dim sProgram As String = "SampleTrial" & Guid.NewGuid.ToString("N")
         Try
-            Assert.Equal(29, CTrial.Left(sProgram))
-            Assert.Equal(28, CTrial.Left(sProgram))
+            Dim aLeft() As Integer = Enumerable.Range(1, 31).Select(Function(n) CTrial.Left(sProgram)).ToArray
+            Assert.Equal(Enumerable.Range(0, 30).Reverse.Concat({0}), aLeft)
         Finally
-            Registry.CurrentUser.DeleteSubKeyTree("Software\" & sProgram & "hxsyuz")
+            RemoveTrial(sProgram)
         End Try
     End Sub
 End Class
+
+''' <summary>
+''' Reaches the licence library's private functions by reflection, so that no test spells out
+''' where the trial is kept.
+''' </summary>
+Module Trial
+    Function LicCall(ByVal oType As Type, ByVal sName As String, ByVal sArg As String) As String
+        Return CStr(oType.GetMethod(sName, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {sArg}))
+    End Function
+
+    Sub RemoveTrial(ByVal sProgram As String)
+        Registry.CurrentUser.DeleteSubKeyTree(LicCall(GetType(CTrial), "SubKeyPath", sProgram), False)
+    End Sub
+End Module

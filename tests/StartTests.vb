@@ -1,6 +1,6 @@
 Imports System.IO
 Imports Calvirix.HipaaViewer
-Imports Microsoft.Win32
+Imports Calvirix.Util.LicFile
 
 Public Class StartTests
     <Fact>
@@ -18,37 +18,51 @@ Public Class StartTests
     End Sub
 
     ''' <summary>
-    ''' Runs modMain's licence check for a made-up product whose trial key holds the given value.
+    ''' Runs modMain's licence check for the product and answers the trial dialog with its own
+    ''' button; sLabel gets the dialog's text and the button's.
     ''' </summary>
-    Private Function Licensed(ByVal nStored As Integer, ByVal aAnswers() As Action(Of Form)) As Boolean
-        ' "Smpl" keeps its trial count under Software\SystemShxsyuz
-        Const sKey As String = "Software\SystemShxsyuz"
-        Registry.CurrentUser.DeleteSubKeyTree(sKey, False)
-        If nStored >= 0 Then Registry.CurrentUser.CreateSubKey(sKey).SetValue("systemx", nStored)
+    Private Function Licensed(ByVal sProduct As String, ByRef sLabel As String) As Boolean
         Dim oResult As Object = Nothing
-        Try
-            Answer(Sub() oResult = CallMain("Licensed", "Smpl"), aAnswers)
-        Finally
-            Registry.CurrentUser.DeleteSubKeyTree(sKey, False)
-        End Try
+        Dim sRead As String = ""
+        Answer(Sub() oResult = CallMain("Licensed", sProduct),
+               Sub(f)
+                   sRead = f.Controls("lblTrial").Text & "|" & f.Controls("cmdTrial").Text
+                   Click(f.Controls("cmdTrial").Text)(f)
+               End Sub)
+        sLabel = sRead
         Return CBool(oResult)
     End Function
 
     <Fact>
-    Sub TrialShowsItsRunsLeftAndContinuesOrEndsWhenExpired()
+    Sub TrialWithRunsLeftContinuesTheStart()
+        Dim sProduct As String = "Sample Product " & Guid.NewGuid.ToString("N")
         Dim sLabel As String = ""
-        Dim oRead As Action(Of Form) = Sub(f)
-                                           sLabel = f.Controls("lblTrial").Text & "|" & f.Controls("cmdTrial").Text
-                                           Click(f.Controls("cmdTrial").Text)(f)
-                                       End Sub
-        Assert.True(Licensed(-1, {oRead}))
-        Assert.Equal("29 times left.|Continue Trial", sLabel)
-        ' one run left is no run left
-        Assert.False(Licensed(30 * 11 + 2, {oRead}))
-        Assert.Equal("1 times left.|Continue Trial", sLabel)
-        Assert.False(Licensed(30 * 7, {oRead}))
-        Assert.StartsWith("Your evaluation period has expired.", sLabel)
-        Assert.EndsWith("|Exit Program", sLabel)
+        Try
+            Assert.True(Licensed(sProduct, sLabel))
+            Assert.Equal("29 times left.|Continue Trial", sLabel)
+        Finally
+            RemoveTrial(LicCall(GetType(CLicense), "RegistryEntry", sProduct))
+        End Try
+    End Sub
+
+    <Fact>
+    Sub TrialAtItsLastRunOrExpiredEndsTheStart()
+        Dim sProduct As String = "Sample Product " & Guid.NewGuid.ToString("N")
+        Dim sProgram As String = LicCall(GetType(CLicense), "RegistryEntry", sProduct)
+        Dim sLabel As String = ""
+        Try
+            For n As Integer = 1 To 28
+                CTrial.Left(sProgram)
+            Next
+            ' one run left is no run left
+            Assert.False(Licensed(sProduct, sLabel))
+            Assert.Equal("1 times left.|Continue Trial", sLabel)
+            Assert.False(Licensed(sProduct, sLabel))
+            Assert.StartsWith("Your evaluation period has expired.", sLabel)
+            Assert.EndsWith("|Exit Program", sLabel)
+        Finally
+            RemoveTrial(sProgram)
+        End Try
     End Sub
 
     <Fact>
