@@ -138,18 +138,12 @@ Public Class DocumentWindowTests
 
     <Fact>
     Sub CodesetLookupStartsTheProgramTheSettingNames()
-        Dim sScript As String = TempFile("#!/bin/sh" & vbLf & "touch ""$0.ran""" & vbLf)
-        Process.Start("chmod", "+x " & sScript).WaitForExit()
+        Dim sScript As String = RecordingScript()
         Dim fm As FMain = NewMain()
         Try
             Global.My.MySettings.Default.CodeLookupProgram = sScript
             Answer(Sub() fm.mnuViewCodesetLookup.PerformClick())
-            Dim nWait As Integer = 0
-            Do Until File.Exists(sScript & ".ran") OrElse nWait > 50
-                Threading.Thread.Sleep(100)
-                nWait += 1
-            Loop
-            Assert.True(File.Exists(sScript & ".ran"))
+            Assert.NotEmpty(ScriptRun(sScript))
         Finally
             fm.Close()
             Global.My.MySettings.Default.Reset()

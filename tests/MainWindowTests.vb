@@ -142,6 +142,25 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Sub HelpContentsOpensTheCompiledHelpFileInTheHelpViewer()
+        Dim sScript As String = RecordingScript()
+        Dim sDir As String = Environment.CurrentDirectory
+        Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", sScript)
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Dim fm As FMain = NewMain()
+        Try
+            Answer(Sub() fm.mnuHelpContents.PerformClick())
+            Dim sHelp As String = ScriptRun(sScript)
+            Assert.Equal("HipaaViewer.chm", Path.GetFileName(sHelp))
+            Assert.Equal("ITSF", Text.Encoding.ASCII.GetString(File.ReadAllBytes(sHelp), 0, 4))
+        Finally
+            fm.Close()
+            Environment.CurrentDirectory = sDir
+            Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Sub CodesetLookupListsWhereACodeIsUsed()
         Dim fm As FMain = NewMain()
         Dim aRows As New List(Of String)

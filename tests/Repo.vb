@@ -27,6 +27,25 @@ Module Repo
         Return sFile
     End Function
 
+    ''' <summary>
+    ''' A shell script that, when run, writes its working folder and first argument, as one
+    ''' path, to the script's name with ".ran" added; ScriptRun waits for that and reads it.
+    ''' </summary>
+    Function RecordingScript() As String
+        Dim sScript As String = TempFile("#!/bin/sh" & vbLf & "echo ""$PWD/$1"" > ""$0.tmp"" && mv ""$0.tmp"" ""$0.ran""" & vbLf)
+        Process.Start("chmod", "+x " & sScript).WaitForExit()
+        Return sScript
+    End Function
+
+    Function ScriptRun(ByVal sScript As String) As String
+        Dim nWait As Integer = 0
+        Do Until File.Exists(sScript & ".ran") OrElse nWait > 50
+            Threading.Thread.Sleep(100)
+            nWait += 1
+        Loop
+        Return File.ReadAllText(sScript & ".ran").Trim
+    End Function
+
     Function SchemaTree(ByVal tvS As TreeView) As clsNodeS
         Return clsTreeS.BuildSchemaTree(tvS, File.ReadAllText(Path.Combine(DefFolder(), "837P.TXT")), "837P")
     End Function
