@@ -77,11 +77,7 @@ Public Class DocumentWindowTests
             Assert.True(nPages > 1)
             Answer(Sub() fm.mnuFilePrint.PerformClick(), Ok)
             Assert.Equal({nPages, nPages}, {nPreviewed, nPrinted})
-            Dim nWait As Integer = 0
-            Do Until nPdfs() > nBefore OrElse nWait > 300
-                Threading.Thread.Sleep(100)
-                nWait += 1
-            Loop
+            WaitUntil(Function() nPdfs() > nBefore, 300)
             Assert.Equal(nBefore + 1, nPdfs())
 
             Answer(Sub() fm.mnuFilePrintPreview.PerformClick(), Sub(f) f.Close())

@@ -38,13 +38,21 @@ Module Repo
     End Function
 
     Function ScriptRun(ByVal sScript As String) As String
+        WaitUntil(Function() File.Exists(sScript & ".ran"), 50)
+        Return File.ReadAllText(sScript & ".ran").Trim
+    End Function
+
+    ''' <summary>
+    ''' Waits, a tenth of a second at a time and at most nTenths of them, for something another
+    ''' process does.
+    ''' </summary>
+    Sub WaitUntil(ByVal bDone As Func(Of Boolean), ByVal nTenths As Integer)
         Dim nWait As Integer = 0
-        Do Until File.Exists(sScript & ".ran") OrElse nWait > 50
+        Do Until bDone() OrElse nWait > nTenths
             Threading.Thread.Sleep(100)
             nWait += 1
         Loop
-        Return File.ReadAllText(sScript & ".ran").Trim
-    End Function
+    End Sub
 
     Function SchemaTree(ByVal tvS As TreeView) As clsNodeS
         Return clsTreeS.BuildSchemaTree(tvS, File.ReadAllText(Path.Combine(DefFolder(), "837P.TXT")), "837P")
