@@ -79,6 +79,17 @@ Public Class TreeTests
     End Sub
 
     <Fact>
+    Sub SegmentAfterTheSchemaIsUsedUpEndsTheBuildWithAnErrorNode()
+        Dim sFile As String = TempFile(File.ReadAllText(DemoFile()) & "XYZ*1~")
+        Dim sError As String = ""
+        Dim ndRoot As clsNodeD = Nothing
+        Answer(Sub() ndRoot = DocTree(New TreeView, sFile, sError), Ok)
+        Assert.Equal({"Stack empty."}, Messages)
+        Assert.EndsWith("Failed segment:XYZ*1", sError)
+        Assert.Equal("XYZ ???", ndRoot.LastNode.Text)
+    End Sub
+
+    <Fact>
     Sub LoopsRepeatUpToTheirMaximumAndKeysTellThemApart()
         Dim sDemo As String = File.ReadAllText(DemoFile())
         Dim sLine As String = "LX*1~" & vbLf & "SV1*HC:99213*125*UN*1***1~" & vbLf & "DTP*472*D8*20261201~" & vbLf

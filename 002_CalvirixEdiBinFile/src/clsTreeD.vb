@@ -460,6 +460,7 @@ Public Class clsTreeD
         If ndS.NextNode Is Nothing Then
             If moStackS.Count = 0 Then
                 MsgBox("Stack empty.")
+                ndS = Nothing 'no schema node left
             Else
                 PopNode()
                 'based on max rows of the segment just popped:
