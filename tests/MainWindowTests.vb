@@ -38,6 +38,19 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Sub SettingsNeverSetAreSavedWithTheirDefaults()
+        For Each sDir As String In Directory.GetDirectories(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "HipaaTests_*", SearchOption.AllDirectories)
+            Directory.Delete(sDir, True)
+        Next
+        With Global.My.MySettings.Default
+            .Reload()
+            NewMain().Close()
+            .Reload()
+            Assert.Equal({"Yellow", "txt"}, { .SmaNodeColor.Name, .ediFileExt})
+        End With
+    End Sub
+
+    <Fact>
     Sub EndedSessionOpensNoFile()
         Dim fm As FMain = NewMain()
         Try
