@@ -72,7 +72,17 @@ Public Class DocumentWindowTests
             AddHandler fm.moPrintDocument.PrintPage, Sub()
                                                          If fm.moPrintDocument.PrintController.IsPreview Then nPreviewed += 1 Else nPrinted += 1
                                                      End Sub
-            Answer(Sub() fm.mnuFilePrintPreview.PerformClick(), Sub(f) f.Close())
+            ' The preview makes its pages when it is first painted, which a loaded machine may not
+            ' have done yet when the dialog is answered. Each preview here comes when as many pages
+            ' have been previewed as printed.
+            Dim ClosePreview As Action(Of Form) = Sub(f)
+                                                      WaitUntil(Function()
+                                                                    Application.DoEvents()
+                                                                    Return nPreviewed > nPrinted
+                                                                End Function, 300)
+                                                      f.Close()
+                                                  End Sub
+            Answer(Sub() fm.mnuFilePrintPreview.PerformClick(), ClosePreview)
             Dim nPages As Integer = nPreviewed
             Assert.True(nPages > 1)
             Answer(Sub() fm.mnuFilePrint.PerformClick(), Ok)
@@ -80,7 +90,7 @@ Public Class DocumentWindowTests
             WaitUntil(Function() nPdfs() > nBefore, 300)
             Assert.Equal(nBefore + 1, nPdfs())
 
-            Answer(Sub() fm.mnuFilePrintPreview.PerformClick(), Sub(f) f.Close())
+            Answer(Sub() fm.mnuFilePrintPreview.PerformClick(), ClosePreview)
             Assert.Equal({2 * nPages, nPages}, {nPreviewed, nPrinted})
             Assert.Empty(Messages)
         Finally
