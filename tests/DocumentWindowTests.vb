@@ -73,8 +73,8 @@ Public Class DocumentWindowTests
                                                          If fm.moPrintDocument.PrintController.IsPreview Then nPreviewed += 1 Else nPrinted += 1
                                                      End Sub
             ' The preview makes its pages when it is first painted, which a loaded machine may not
-            ' have done yet when the dialog is answered. Each preview here comes when as many pages
-            ' have been previewed as printed.
+            ' have done yet when the dialog is answered. Before each preview here as many pages have
+            ' been previewed as printed, so more previewed than printed means its pages are made.
             Dim ClosePreview As Action(Of Form) = Sub(f)
                                                       WaitUntil(Function()
                                                                     Application.DoEvents()
