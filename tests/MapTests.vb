@@ -51,13 +51,15 @@ Public Class MapTests
         Dim ndIsa As clsNodeS = CType(ndRoot.FirstNode, clsNodeS)
         ndIsa.AddPrintItem("S", FormPrintType.FormPrintLocation, "", "", 100, 200, 0, 0)
         ndIsa.AddPrintItem("S", FormPrintType.FormPrintFixString, "", "CLAIM FORM", 1, 2, 3, 4)
+        ' the interchange date has six digits
+        CType(Find(ndIsa, "09 "), clsNodeS).AddPrintItem("S", FormPrintType.FormPrintFixString, "", "MM/DD/YY", 11, 12, 0, 0)
         ndIsa.AddPrintItem("S", FormPrintType.FormPrintVariable, " total ", "n,$", 5, 6, 7, 8)
         Dim ndLoop As TreeNode = Find(ndRoot, "Loop 2010BA")
         CType(Find(ndLoop, "03 "), clsNodeS).AddPrintItem("S", FormPrintType.FormPrintFixString, "", "", 10, 20, 30, 40)
         CType(Find(ndLoop, "02 "), clsNodeS).AddPrintItem("S", FormPrintType.FormPrintSelect, "1", "X", 50, 60, 0, 0)
         CType(Find(ndLoop, "01 "), clsNodeS).AddPrintItem("S", FormPrintType.FormPrintCombo, "", "{4}, {3}", 70, 80, 0, 0)
         CType(Find(ndLoop, "04 "), clsNodeS).AddPrintItem("P", FormPrintType.FormPrintFixString, "", "", 9, 9, 0, 0)
-        CType(Find(Find(ndRoot, "Loop 2300"), "02 "), clsNodeS).AddPrintItem("S", FormPrintType.FormPrintVarMath, "TOTAL", "ADD", 0, 0, 0, 0)
+        CType(Find(Find(ndRoot, "Loop 2300"), "02 "), clsNodeS).AddPrintItem("S", FormPrintType.FormPrintVarMath, "Total", "ADD", 0, 0, 0, 0)
 
         Dim oTreeD As New clsTreeD
         Dim sError As String = ""
@@ -72,6 +74,6 @@ Public Class MapTests
             aText.Add(String.Format("{0}@{1},{2}", oItem.sData, oItem.nX, oItem.nY))
         Next
         ' the form location moves every item; only scope S prints
-        Assert.Equal({"CLAIM FORM@101,202", "JANE, DOE@170,280", "X@150,260", "DOE@110,220", "$125.00@105,206"}, aText)
+        Assert.Equal({"CLAIM FORM@101,202", "12/15/26@111,212", "JANE, DOE@170,280", "X@150,260", "DOE@110,220", "$125.00@105,206"}, aText)
     End Sub
 End Class

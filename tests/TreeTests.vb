@@ -27,6 +27,12 @@ Public Class TreeTests
         Dim oSub As clsSubDE = CType(ndClm05.moSubDE(2), clsSubDE)
         Assert.Equal(3, oSub.nIndex)
         Assert.Equal("Claim Frequency Type Code", oSub.sDescription)
+
+        ' a line the schema does not know ends the build, and the tree view draws again
+        Dim tvBad As New TreeView
+        Answer(Sub() clsTreeS.BuildSchemaTree(tvBad, "A??*XYZ*1", "bad"), Ok)
+        Assert.StartsWith("Could not build Schema Tree:", Messages.Single)
+        Assert.Equal(0, GetType(TreeView).GetField("update_stack", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(tvBad))
     End Sub
 
     <Fact>
@@ -40,6 +46,7 @@ Public Class TreeTests
         clsTreeS.WriteSchema2File(CType(tv.Nodes(0).FirstNode, clsNodeS), sFile2)
         Assert.Equal(File.ReadAllText(sFile), File.ReadAllText(sFile2))
         Assert.StartsWith("A??*LS*0001*1**Interchange Control" & Environment.NewLine & "ISA*00*R*1*Interchange Control Header", File.ReadAllText(sFile))
+        Assert.Contains(Environment.NewLine & "A??*LS*2010BA*1*IL*Subscriber Name*1" & Environment.NewLine, File.ReadAllText(sFile))
     End Sub
 
     <Fact>
@@ -87,6 +94,18 @@ Public Class TreeTests
         Assert.Equal({"Stack empty."}, Messages)
         Assert.EndsWith("Failed segment:XYZ*1", sError)
         Assert.Equal("XYZ ???", ndRoot.LastNode.Text)
+    End Sub
+
+    <Fact>
+    Sub KeyedSegmentWithoutItsKeyElementMatchesNone()
+        Dim sSchema As String = File.ReadAllText(Path.Combine(DefFolder(), "837P.TXT")).Replace("A??*LS*1000A", "A??*ESS*2*References" & vbLf & "REF*00*O*1*Reference*AB" & vbLf & "REF*01*R*ID*2*3*Qualifier" & vbLf & "REF*02*R*AN*1*50*Identification" & vbLf & "A??*ESE" & vbLf & "A??*LS*1000A")
+        Dim sDemo As String = File.ReadAllText(DemoFile())
+        Dim sError As String = "x"
+        Call New clsTreeD().Build(New TreeView, TempFile(sDemo.Replace("NM1*41*", "REF*XY*AB~NM1*41*")), clsTreeS.BuildSchemaTree(New TreeView, sSchema, "837P"), AscW("*"c), AscW("~"c), AscW(":"c), sError)
+        Assert.Equal("", sError)
+        ' trailing elements left off: the key position is past the last element
+        Call New clsTreeD().Build(New TreeView, TempFile(sDemo.Replace("NM1*41*", "REF*XY~NM1*41*")), clsTreeS.BuildSchemaTree(New TreeView, sSchema, "837P"), AscW("*"c), AscW("~"c), AscW(":"c), sError)
+        Assert.StartsWith("Segment matching failed." & vbCrLf & "Failed segment:REF*XY", sError)
     End Sub
 
     <Fact>

@@ -39,6 +39,7 @@ Public Class clsTreeS
             tvc.EndUpdate()
             sr.Close()
         Catch ex As Exception
+            tvc.EndUpdate()
             MsgBox("Could not build Schema Tree:" & ex.Message, MsgBoxStyle.Critical)
         End Try
         ' On failure the error is only shown and the partly built root is still returned, so
@@ -169,10 +170,12 @@ Public Class clsTreeS
         Dim fst As New IO.FileStream(sFile, IO.FileMode.CreateNew, IO.FileAccess.Write, IO.FileShare.None)
         Dim sw As New IO.StreamWriter(fst)
 
-        WritePrintTreeS(ndRoot, sw)
-
-        sw.Close()
-        fst.Close()
+        Try
+            WritePrintTreeS(ndRoot, sw)
+        Finally
+            sw.Close()
+            fst.Close()
+        End Try
     End Sub
     Public Shared Sub WriteDbMap2File(ByVal ndRoot As clsNodeS, ByVal sFile As String)
         Dim fst As New IO.FileStream(sFile, IO.FileMode.CreateNew, IO.FileAccess.Write, IO.FileShare.None)

@@ -341,10 +341,8 @@ Public Class clsNodeS
             sLine = ""
             sType = ""
             For Each oItem In moPrintItems
-                ' FormPrintNone leaves sType as it was: the previous item's code, or empty for the
-                ' first item.
                 Select Case oItem.mnPrintType
-                    Case FormPrintType.FormPrintNone
+                    Case FormPrintType.FormPrintNone : sType = "*0*"
                     Case FormPrintType.FormPrintFixString : sType = "*1*"
                     Case FormPrintType.FormPrintSelect : sType = "*2*"
                     Case FormPrintType.FormPrintCombo : sType = "*3*"
@@ -818,8 +816,11 @@ Public Class clsNodeS
     ' Loop structure
     '
     Private Function LoopStart() As String
-        '  A??*LS*name*repeat*keys*desc
-        Return ("A??*LS*" & Me.msLoopName & "*" & Me.mnRepeatMax.ToString & "*" & msKey & "*" & msDescription)
+        '  A??*LS*name*repeat*keys*desc[*pos]
+        Dim sLine As String = "A??*LS*" & Me.msLoopName & "*" & Me.mnRepeatMax.ToString & "*" & msKey & "*" & msDescription
+        ' Only a line that gave the key position set the key segment position.
+        If mnKeySegmentPos > 0 Then sLine &= "*" & mnKeyDEPos.ToString
+        Return sLine
     End Function
 
     Private Function LoopEnd() As String

@@ -85,11 +85,12 @@ Public Class clsReadBinFiles
         Dim nTrial As Integer
         Dim sLicense As String = ""
         Try
-            sFile = DecompressFile(sFile)
-            moBinFiles.Add(sFile.ToUpper, sFile)
+            ' The bin is known by the path given, and read from its decompressed copy.
+            Dim sBin As String = DecompressFile(sFile)
+            moBinFiles.Add(sFile.ToUpper, sBin)
 
             ' add files tree of template files into Template array list.
-            If ReadDirFromBinFile(sFile, sLicense, nTrial) Then
+            If ReadDirFromBinFile(sBin, sLicense, nTrial) Then
                 If msSystemBin.Length = 0 Then
                     msSystemBin = sFile.Trim.ToUpper
                     msLicense = sLicense
@@ -101,7 +102,7 @@ Public Class clsReadBinFiles
                 End If
                 bRet = True
             Else
-                moBinFiles.Remove(sFile.ToUpper)
+                RemoveBinFile(sFile)
             End If
         Catch ex1 As ArgumentException
             MsgBox("Failed to add definition file:" & sFile)
@@ -120,9 +121,10 @@ Public Class clsReadBinFiles
 
         ' remove a bin file and all template in it.
         If moBinFiles.Contains(sFile.ToUpper) Then
+            Dim sBin As String = CStr(moBinFiles(sFile.ToUpper))
             moBinFiles.Remove(sFile.ToUpper)
 
-            Dim sKey As String = sFile.ToUpper
+            Dim sKey As String = sBin.ToUpper
             Dim oTmp As DictionaryEntry
             Dim oTemplateFile As clsTemplateFile
             Dim oHtp As New Hashtable
@@ -143,6 +145,7 @@ Public Class clsReadBinFiles
                 End Try
 
             Next
+            File.Delete(sBin)
             bRet = True
         Else
             MsgBox("Template definition file not found:" & sFile, MsgBoxStyle.Information)
@@ -260,7 +263,7 @@ Public Class clsReadBinFiles
 
         For i = 0 To nlength - 1
             bytChar = maBuffer(nOffset + i)
-            bytChar = bytChar - ((nDecodeOffset + i) Mod 18) * 7
+            bytChar = (bytChar - ((nDecodeOffset + i) Mod 18) * 7 + 256) Mod 256
             sData.Append(Chr(bytChar))
         Next
         Return sData.ToString
@@ -310,7 +313,6 @@ Public Class clsReadBinFiles
                 If (maBuffer(0) <> 86) Or (maBuffer(1) <> 86) Then
                     MsgBox("Unknown template file:" & sFile, MsgBoxStyle.Critical)
                 ElseIf Me.ReadFileDir(sFile, ofs, oReader, ConvertInt32(2), ConvertInt32(6)) Then
-                    mbOpened = True
                     bRet = True
                 End If
             End If
@@ -474,6 +476,8 @@ Public Class clsReadBinFiles
             End If
         Catch ex As Exception
             MsgBox("Could not open HIPAA Definition file:" & sFile & ControlChars.NewLine & "Error:" & ex.Message, MsgBoxStyle.Critical)
+        Finally
+            If Not bRet AndAlso Not moFs Is Nothing Then moFs.Close()
         End Try
         Return bRet
     End Function
@@ -499,8 +503,11 @@ Public Class clsReadBinFiles
                     .bOpen = True
                     .sName = sFile
                     .nOffset = 1
+                Else
+                    .bOpen = False
                 End If
             End With
+            If Not aOpenFiles(nFile).bOpen Then nFile = 0
         End If
         Return nFile
     End Function
@@ -525,7 +532,7 @@ Public Class clsReadBinFiles
                 oFile.nSize = ConvertInt32(118)
                 oFile.sName = nBlocks(0)
                 oFile.sKeyName = UCase(nBlocks(0))
-                oFile.sDescription = nBlocks(1).Trim
+                If nBlocks.Length > 1 Then oFile.sDescription = nBlocks(1).Trim Else oFile.sDescription = ""
                 moFiles.Add(oFile.sKeyName, oFile)
             Next
             bRet = True

@@ -291,8 +291,8 @@ Public Class clsTreeD
         ElseIf (ndS.NodeId = "XXX") Then
             '2. Segment code="XXX" and key="" 
             '   This wildcard segment matches everything EXCEPT structure codes
-            '   such as ISE, GE, or SE
-            If (ma(0) = "ISE") Or _
+            '   such as IEA, GE, or SE
+            If (ma(0) = "IEA") Or _
                (ma(0) = "GE") Or _
                (ma(0) = "SE") Then
                 MatchSegment = Result.NotMatched
@@ -407,7 +407,9 @@ Public Class clsTreeD
 
         ndSma = ndS.FirstNode
         Do Until ndSma Is Nothing
-            If MatchKey(ndSma, ma(nKeyDEPosition), cCelimiter) AndAlso _
+            ' As in MatchLoopKey, a key position past the last element never matches.
+            If nKeyDEPosition <= UBound(ma) AndAlso _
+               MatchKey(ndSma, ma(nKeyDEPosition), cCelimiter) AndAlso _
                (ndSma.RepeatOk(mndSystemLoop)) Then
                 PushNode()
                 ndDma = BuildSystemNode(ndDocParent, ndS)
@@ -441,7 +443,7 @@ Public Class clsTreeD
         nKeySegmentPosition = ndS.KeySegmentPosition
         nKeyDEPosition = ndS.KeyDEPosition
         Do Until ndSma Is Nothing
-            If MatchKey(ndSma, ma(nKeyDEPosition), cCelimiter) Then
+            If nKeyDEPosition <= UBound(ma) AndAlso MatchKey(ndSma, ma(nKeyDEPosition), cCelimiter) Then
                 ndDma = BuildSystemNode(ndDocParent, ndS)
                 BuildSegmentNode(ndDma, ndSma)
                 Return Result.Matched
@@ -744,9 +746,9 @@ Public Class clsTreeD
                         SetPrintArea(oItem, nTableOffset, oInst.mnPrintX, oInst.mnPrintY, oInst.mnPrintW, oInst.mnPrintH) 'mnFormX. mnFormY
                         oItem.sData = FormatString(ndD.DnodeValue, oInst.sPrintData)
                     Case FormPrintType.FormPrintSelect
-                        oItem = New PrintField()
                         oInstP = oEntry.Value
                         If oInst.sKey.Trim.ToUpper = ndD.DnodeValue.Trim.ToUpper Then
+                            oItem = New PrintField()
                             SetPrintArea(oItem, nTableOffset, oInst.mnPrintX, oInst.mnPrintY, oInst.mnPrintW, oInst.mnPrintH) 'mnFormX. mnFormY
                             oItem.sData = oInst.sPrintData
                         End If
@@ -920,8 +922,10 @@ Public Class clsTreeD
         Dim sRet As String
 
         ' The value is read as four year digits, then month, then day (characters 0-3, 4-5 and
-        ' 6-7). A value shorter than 8 characters makes Substring throw. "YYYY" takes all four
-        ' year digits, and plain "YY" takes characters 2-3.
+        ' 6-7). A six-digit date (YYMMDD) is padded on the left to the same places, so its
+        ' "YYYY" has no century. "YYYY" takes all four year digits, and plain "YY" takes
+        ' characters 2-3.
+        sDate = sDate.PadLeft(8)
         sRet = sFormat.Replace("DD", sDate.Substring(6, 2))
         sRet = sRet.Replace("MM", sDate.Substring(4, 2))
         If sFormat.IndexOf("YYYY") < 0 Then
@@ -992,10 +996,9 @@ Public Class clsTreeD
         Dim sKey As String
         Dim oVar As clsFormVariable
 
-        ' The name is looked up exactly as written, while definitions are stored trimmed and
-        ' uppercased. Only type "N" with operation "ADD" changes a value. A value that fails to
+        ' The name is looked up trimmed and uppercased, as definitions are stored. Only type "N" with operation "ADD" changes a value. A value that fails to
         ' parse is reported and leaves the total unchanged.
-        sKey = oInst.sKey
+        sKey = oInst.sKey.Trim.ToUpper
         If moVariables.Contains(sKey) Then
             Try
                 oVar = moVariables.Item(sKey)

@@ -211,6 +211,7 @@ Public Class clsWriteBinFile
       oFileWriter.Close()
       Return True
     Catch ex As System.Exception
+      If Not oFileWriter Is Nothing Then oFileWriter.Close()
       MsgBox("Write bin file error:" & ex.Message)
     End Try
   End Function
@@ -233,7 +234,10 @@ Public Class clsWriteBinFile
       oWriteStm.Close()
       oWriteFile.Close()
     Catch ex As System.Exception
+      If Not oWriteFile Is Nothing Then oWriteFile.Close()
       MsgBox("Could not merge file:" & sInFile & " Error:" & ex.Message, MsgBoxStyle.Critical)
+      ' The document is not packed from a partly merged file.
+      Throw
     End Try
   End Sub
 
@@ -259,7 +263,7 @@ Public Class clsWriteBinFile
       If Len(sIn) > 0 AndAlso sIn.Substring(0, 1) <> ";" _
          Then
         aData = Split(sIn, "*")
-        If aData(0) = "???" And UCase(aData(1)) = "FILE" _
+        If aData(0) = "???" AndAlso UCase(aData(1)) = "FILE" _
         Then
           MergeFile(sDir, aData(2), oWriter)
         Else
@@ -296,8 +300,8 @@ Public Class clsWriteBinFile
           MsgBox("Non ASCII character in file:" & sInFile & "offset=" & nCount, MsgBoxStyle.Information)
         End If
         ' Shift repeats every 18 characters, e.g. the 3rd character gets 21 added. ASCII input
-        ' stays in a byte: 127 + 17*7 = 246.
-        nChar = nChar + ((nCount Mod 18) * 7)
+        ' stays in a byte: 127 + 17*7 = 246; a character above 127 may wrap past 255.
+        nChar = (nChar + ((nCount Mod 18) * 7)) Mod 256
         oBinWriter.Write(nChar)
         nCount = nCount + 1
       Next
@@ -462,7 +466,7 @@ Public Class clsWriteBinFile
         sIn = sIn.Trim
         If sIn.Length > 0 AndAlso sIn.Substring(0, 1) <> ";" Then
           aLine = Split(sIn, "*")
-          If aLine(0) = "???" And aLine(1).ToUpper = "DESCRIPTION" Then
+          If aLine(0) = "???" AndAlso aLine(1).ToUpper = "DESCRIPTION" Then
             sRet = aLine(2).Trim
             Exit Do
           End If
@@ -470,6 +474,7 @@ Public Class clsWriteBinFile
       Loop
       oFile.Close()
     Catch ex As System.Exception
+      If Not oFile Is Nothing Then oFile.Close()
       MsgBox("Error:" & ex.Message)
     End Try
     FileDescription = sRet
