@@ -52,6 +52,12 @@ Public Class DocumentWindowTests
             Assert.Equal(2, ndTop.Nodes.Count)
             Assert.Equal("2**22*0", ndTop.Nodes(1).Tag)
             Assert.Equal("(JANE DOE) Subscriber Hierarchical Level", ndTop.Nodes(1).Text)
+
+            ' an id may hold letters
+            fd = OpenDoc(fm, TempFile(File.ReadAllText(DemoFile()).Replace("HL*2*1*22*0~", "HL*A2*1*22*0~")))
+            Answer(Sub() fd.tb.SelectedIndex = 3)
+            Assert.Empty(Messages)
+            Assert.Equal("A2*1*22*0", fd.tvH.Nodes(0).Nodes(0).Nodes(0).Tag)
         Finally
             fm.Close()
         End Try
@@ -68,17 +74,17 @@ Public Class DocumentWindowTests
             Assert.StartsWith("  Interchange Control [Loop 0001 Interchange Control]" & vbCrLf & "    ISA [ISA Interchange Control Header]" & vbCrLf & "      00 [01 Authorization Information Qualifier]" & vbCrLf, sText)
             Assert.EndsWith("    IEA [IEA Interchange Control Trailer]" & vbCrLf & "      1 [01 Number of Included Functional Groups]" & vbCrLf & "      000000101 [02 Interchange Control Number]" & vbCrLf, sText)
 
-            Dim nPreviewed, nPrinted As Integer
+            Dim nPreviewed, nPrinted, nFrom As Integer
             AddHandler fm.moPrintDocument.PrintPage, Sub()
                                                          If fm.moPrintDocument.PrintController.IsPreview Then nPreviewed += 1 Else nPrinted += 1
                                                      End Sub
             ' The preview makes its pages when it is first painted, which a loaded machine may not
-            ' have done yet when the dialog is answered. Before each preview here as many pages have
-            ' been previewed as printed, so more previewed than printed means its pages are made.
+            ' have done yet when the dialog is answered; each preview is answered once it has made
+            ' pages past the nFrom previewed before it.
             Dim ClosePreview As Action(Of Form) = Sub(f)
                                                       WaitUntil(Function()
                                                                     Application.DoEvents()
-                                                                    Return nPreviewed > nPrinted
+                                                                    Return nPreviewed > nFrom
                                                                 End Function, 300)
                                                       f.Close()
                                                   End Sub
@@ -90,9 +96,16 @@ Public Class DocumentWindowTests
             WaitUntil(Function() nPdfs() > nBefore, 300)
             Assert.Equal(nBefore + 1, nPdfs())
 
+            nFrom = nPreviewed
             Answer(Sub() fm.mnuFilePrintPreview.PerformClick(), ClosePreview)
             Assert.Equal({2 * nPages, nPages}, {nPreviewed, nPrinted})
             Assert.Empty(Messages)
+
+            ' a landscape page holds fewer lines
+            fm.moPrintDocument.DefaultPageSettings.Landscape = True
+            nFrom = nPreviewed
+            Answer(Sub() fm.mnuFilePrintPreview.PerformClick(), ClosePreview)
+            Assert.True(nPreviewed - nFrom > nPages)
         Finally
             fm.Close()
         End Try

@@ -111,6 +111,8 @@ Public Class MainWindowTests
             Dim fd As FDoc = OpenDoc(fm, TempFile(File.ReadAllText(DemoFile()).Replace("BHT*", "ZZZ*1~BHT*")))
             Assert.StartsWith("Document parsing error detected." & vbCrLf & vbCrLf & "Error:Segment matching failed.", Messages.Single)
             Assert.Equal("error", Find(fd.tvD.Nodes(0), "ZZZ ???").ImageKey)
+            ' the error nodes, which hang beside the interchange, are printed too
+            Assert.Contains(vbCrLf & "  ZZZ ???", fd.PrintDocument())
         Finally
             fm.Close()
         End Try

@@ -71,7 +71,7 @@ Friend Class clsDefFiles
         If (System.IO.File.Exists(sFile) = False) Then Return False
 
         Try
-            moFs = New System.IO.FileStream(sFile, IO.FileMode.Open)
+            moFs = New System.IO.FileStream(sFile, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
             moReader = New System.IO.BinaryReader(moFs)
             If moReader.Read(maBuffer, 0, 256) <> 256 Then
                 MsgBox("Failed to read File Header.", vbCritical)
@@ -92,6 +92,8 @@ Friend Class clsDefFiles
 
         Catch ex As Exception
             MsgBox("Could not open HIPAA Definition file:" & sFile & vbCrLf & "Error:" & ex.Message, vbCritical)
+        Finally
+            If Not bResults AndAlso Not moFs Is Nothing Then moFs.Close()
         End Try
         Return bResults
     End Function
@@ -325,9 +327,9 @@ Friend Class clsDefFiles
         For nScan = 0 To nlength - 1
             nchar = maBuffer(nOffset + nScan)
             ' The position is 1-based. For example, the byte at position 3 loses (3 Mod 18) * 7 =
-            ' 21. The amount ranges from 0 to 119, and an encoded byte smaller than its amount
-            ' makes CByte throw.
-            nchar = CByte(nchar - (((nDecodeOffset + nScan) Mod 18) * 7))
+            ' 21. The amount ranges from 0 to 119; a byte that wrapped past 255 when it was
+            ' written wraps back.
+            nchar = CByte((nchar - (((nDecodeOffset + nScan) Mod 18) * 7) + 256) Mod 256)
             sBuild.Append(Chr(nchar))
         Next
         Return sBuild.ToString

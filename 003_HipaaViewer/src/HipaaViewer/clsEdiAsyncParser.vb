@@ -32,7 +32,7 @@ Namespace HipaaViewer
 
         Public Enum AsyncParserErrors
             apErrorInvalidFormat = 1
-            apErrorNotEOS = 1
+            apErrorNotEOS = 2
         End Enum
 
         Private bSaveIsa As Boolean
@@ -113,8 +113,13 @@ Namespace HipaaViewer
 
             ' get next line
             Do While mbParsing
+                nPos = nCurPos
                 line = Trim(GetNextLine())
-                If Len(line) = 0 Then Exit Do
+                ' An empty segment is passed over; only a missing terminator ends the loop.
+                If Len(line) = 0 Then
+                    If nCurPos = nPos Then Exit Do
+                    Continue Do
+                End If
 
                 ' getting around the poor divide on Selimiter
                 ' assume that first line is always in isa format

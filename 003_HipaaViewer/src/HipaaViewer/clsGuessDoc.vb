@@ -114,7 +114,7 @@ Namespace HipaaViewer
                 End Select
                 ' Binary compare makes the terminator match case-sensitive, unlike the Text
                 ' compare used for the delimiter.
-                If (sSelimiter.Length > 0) And (InStr(1, goMainWin.moOptions.sSelimiterS, sSelimiter, CompareMethod.Binary) > 0) Then
+                If (Len(sSelimiter) > 0) AndAlso (InStr(1, goMainWin.moOptions.sSelimiterS, sSelimiter, CompareMethod.Binary) > 0) Then
                     gfEdiFile = ""
                 Else
                     gfEdiFile = "Could not find segement separator."

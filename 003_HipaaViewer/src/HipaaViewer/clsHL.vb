@@ -65,8 +65,8 @@ Namespace HipaaViewer
                     Exit Sub
                 End If
 
-                n = CInt(ndHL2.FirstNode.Text)
-                If n >= mnNextId Then mnNextId = n + 1
+                ' An id with letters, which HL01 allows, is passed over.
+                If Integer.TryParse(ndHL2.FirstNode.Text, n) AndAlso n >= mnNextId Then mnNextId = n + 1
 
                 ndHL1 = ndHL1.NextNode
             Loop

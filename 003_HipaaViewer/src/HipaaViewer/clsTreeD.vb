@@ -289,7 +289,7 @@ Friend Class clsTreeD
             BuildDnode(ndDocParent, ndS)
         ElseIf ndS.NodeId = "XXX" Then
             'It ignores TA1 segment, because it is only a way to respose.
-            If ma(0) = "ISE" Or ma(0) = "GE" Or ma(0) = "SE" Then
+            If ma(0) = "IEA" Or ma(0) = "GE" Or ma(0) = "SE" Then
                 MatchSegment = MatchCode.innoMatch
             Else
                 MatchSegment = MatchCode.inMatched

@@ -79,6 +79,8 @@ Friend Class clsTreeS
             moReader.Close()
             moReader = Nothing
         Catch ex As Exception
+            tvc.EndUpdate()
+            If Not moReader Is Nothing Then moReader.Close()
             MsgBox("Could not open EDI definition file.", MsgBoxStyle.Critical)
         End Try
 
@@ -184,6 +186,8 @@ Friend Class clsTreeS
         Dim aLine() As String
 
         Try
+            ' An earlier set's merged file must not be read for this one if this merge fails.
+            If IO.File.Exists(msSchemaFile) Then IO.File.Delete(msSchemaFile)
             'First open the set definition file and get the list of files to merge
             'into the temporary file.
             Dim hFile As Short
@@ -267,6 +271,8 @@ Friend Class clsTreeS
             reader = Nothing
             writer = Nothing
         Catch ex As Exception
+            If Not reader Is Nothing Then reader.Close()
+            If Not writer Is Nothing Then writer.Close()
             MsgBox("Error:" & ex.Message, MsgBoxStyle.Critical)
         End Try
 

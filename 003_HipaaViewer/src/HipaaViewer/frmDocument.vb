@@ -41,6 +41,9 @@ Public Class frmDocument
 
 		tvD.Nodes.Clear()
 		tvD.Refresh()
+		' The selected node went with the old tree; UpdateSchemaPane below then clears its
+		' highlight in the schema tree.
+		mndActiveD = Nothing
 
 		Dim ndD As TreeNode
 		Dim tD As New clsTreeD
@@ -255,26 +258,27 @@ Public Class frmDocument
 			Return
 		End If
 
-		'next, get the mapped segment in the schema tree
-		mndActiveS = mndActiveD.DnodeSchema
-		If mndActiveS Is Nothing Then
+		lvS.Items.Clear()
+
+		'next, get the mapped segment in the schema tree; mndActiveS stays the node the
+		'Schema tab highlighted, so that tab can clear it
+		Dim ndS As clsNodeS = mndActiveD.DnodeSchema
+		If ndS Is Nothing Then
 			Return
 		End If
-
-		lvS.Items.Clear()
 
 		Dim ins As clsNodeS.NodeSchema = clsNodeS.NodeSchema.SnodeSmaSegment
 
 
 		' Only segment nodes list their element definitions. For any other node the list stays
 		' empty.
-		If mndActiveS.SnodeType <> ins Then
+		If ndS.SnodeType <> ins Then
 			Return
 		End If
 
 		' Element positions are numbered from 1.
 		Dim ctr As Short = 1
-		Dim ndSD As clsNodeS = DirectCast(mndActiveS.FirstNode, clsNodeS)
+		Dim ndSD As clsNodeS = DirectCast(ndS.FirstNode, clsNodeS)
 		Dim lvI As Windows.Forms.ListViewItem
 
 		While Not ndSD Is Nothing

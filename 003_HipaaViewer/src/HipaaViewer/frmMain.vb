@@ -64,11 +64,10 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' End stops the process at once, so the Closing handler does not run on this path and
-    ''' UninitForm does not save the settings.
+    ''' Closing the window runs the Closing handler, so UninitForm saves the settings.
     ''' </summary>
     Private Sub MenuFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileExit.Click
-        End
+        Me.Close()
     End Sub
 
     Private Sub MenuWindowCascade_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuWindowCascade.Click

@@ -221,6 +221,14 @@ Public Class frmOptions
         mbExpandISA = chkExpandISA.Checked
         mbExpandGS = chkExpandGS.Checked
         mbExpandST = chkExpandST.Checked
+        sDelimiter = cboDelimiter.Text
+        ' The list shows the line-break codes by name; they are kept as their codes.
+        Select Case cboSelimiter.Text
+            Case "CR" : sSelimiter = "1"
+            Case "LF" : sSelimiter = "2"
+            Case "CR+LF" : sSelimiter = "3"
+            Case Else : sSelimiter = cboSelimiter.Text
+        End Select
     End Sub
     Private Sub cmdFontDefault_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFontDefault.Click
         ' Defaults change only the preview. fntDoc and fntSchema change on Apply or Ok.

@@ -326,10 +326,15 @@ Public Class FDoc
 
         Try
             ' Starting at -1 lets the first PrintTree call raise it to 0, so top-level lines get
-            ' one two-space indent. The root node itself is skipped; printing starts at its first
-            ' child. If tvD has no nodes, the exception is caught and an empty string is returned.
+            ' one two-space indent. The root node itself is skipped; each of its children is
+            ' printed in turn. If tvD has no nodes, the exception is caught and an empty string
+            ' is returned.
             mnIndent = -1
-            sTree = PrintTree(tvD.Nodes(0).FirstNode)
+            Dim ndTop As clsNodeD = tvD.Nodes(0).FirstNode
+            Do Until ndTop Is Nothing
+                sTree &= PrintTree(ndTop)
+                ndTop = ndTop.NextNode
+            Loop
         Catch oEx As Exception
             MsgBox("Could not print:" & oEx.Message)
         End Try

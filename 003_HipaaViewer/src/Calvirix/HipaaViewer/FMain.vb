@@ -467,6 +467,7 @@ Public Class FMain
                     .WindowState = FormWindowState.Maximized
                 End With
                 loPvDlg.ShowDialog()
+                loPvDlg.Dispose()
                 Exit Sub
             End If
 
@@ -523,10 +524,11 @@ Public Class FMain
         Dim nHeight, nWidth, nPos As Integer
         nPos = 0
 
-        With moPrintDocument.DefaultPageSettings
-            ' The printable area is the paper size less the margins, in hundredths of an inch.
-            nWidth = .PaperSize.Width - .Margins.Left - .Margins.Right
-            nHeight = .PaperSize.Height - .Margins.Top - .Margins.Bottom
+        With e.MarginBounds
+            ' The printable area is the page less the margins, turned for landscape, in
+            ' hundredths of an inch.
+            nWidth = .Width
+            nHeight = .Height
         End With
         ' Stays True until the reader runs out of lines.
         e.HasMorePages = True

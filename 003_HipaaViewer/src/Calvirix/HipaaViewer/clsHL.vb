@@ -55,10 +55,10 @@ Public Class clsHL
                 mnError = 1
                 Exit Do
             End If
-            ' HL01 must be numeric here, since CInt throws otherwise. mnNextId ends one past the
-            ' largest id, so ids 1, 2 and 5 give 6, and renumbered duplicates take 6, 7 and so on.
-            nId = CInt(nd.FirstNode.Text)
-            If nId >= mnNextId Then
+            ' mnNextId ends one past the largest numeric id, so ids 1, 2 and 5 give 6, and
+            ' renumbered duplicates take 6, 7 and so on. An id with letters, which HL01 allows,
+            ' is passed over.
+            If Integer.TryParse(nd.FirstNode.Text, nId) AndAlso nId >= mnNextId Then
                 mnNextId = nId + 1
             End If
             nodD = CType(nodD.NextNode, Edi.BinFile.clsNodeD)

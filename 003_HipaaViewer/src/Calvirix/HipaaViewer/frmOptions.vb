@@ -211,7 +211,7 @@ Public Class frmOptions
     End Function
 
     ''' <summary>
-    ''' Reverses Char2String. Any text starting with "0" is read as "0xHH", using the two characters
+    ''' Reverses Char2String. Text starting with "0x" is read as "0xHH", using the two characters
     ''' after "0x". s must not be empty.
     ''' </summary>
     Private Function String2Char(ByVal s As String) As Char
@@ -219,7 +219,7 @@ Public Class frmOptions
             Return CR
         ElseIf s = "LF" Then
             Return LF
-        ElseIf s(0) = "0"c Then
+        ElseIf s.StartsWith("0x") Then
             Return Hex2Char(s.Substring(2, 2))
         Else
             Return s(0)
