@@ -201,4 +201,16 @@ Public Class MainWindowTests
             fm.Close()
         End Try
     End Sub
+
+    <Fact>
+    Sub EarlierVersionOptionsKeepTheSeparatorsPicked()
+        Dim fo As New Global.HipaaViewer.frmOptions
+        fo.Show()
+        fo.cboDelimiter.Text = "|"
+        fo.cboSelimiter.Text = "CR"
+        fo.cmdApply.PerformClick()
+        fo.Close()
+        ' a line break is kept by its code
+        Assert.Equal({"|", "1"}, {fo.sDelimiter, fo.sSelimiter})
+    End Sub
 End Class
