@@ -996,8 +996,9 @@ Public Class clsTreeD
         Dim sKey As String
         Dim oVar As clsFormVariable
 
-        ' The name is looked up trimmed and uppercased, as definitions are stored. Only type "N" with operation "ADD" changes a value. A value that fails to
-        ' parse is reported and leaves the total unchanged.
+        ' The name is looked up trimmed and uppercased, as definitions are stored. Only type "N"
+        ' with operation "ADD" changes a value. A value that fails to parse is reported and leaves
+        ' the total unchanged.
         sKey = oInst.sKey.Trim.ToUpper
         If moVariables.Contains(sKey) Then
             Try
