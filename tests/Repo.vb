@@ -58,8 +58,11 @@ Module Repo
         Return clsTreeS.BuildSchemaTree(tvS, File.ReadAllText(Path.Combine(DefFolder(), "837P.TXT")), "837P")
     End Function
 
-    Function DocTree(ByVal tvD As TreeView, ByVal sFile As String, ByRef sError As String) As clsNodeD
-        Return New clsTreeD().Build(tvD, sFile, SchemaTree(New TreeView), AscW("*"c), AscW("~"c), AscW(":"c), sError)
+    ''' <summary>
+    ''' Against the shipped 837P schema, or the schema tree given.
+    ''' </summary>
+    Function DocTree(ByVal tvD As TreeView, ByVal sFile As String, ByRef sError As String, Optional ByVal ndSchema As clsNodeS = Nothing) As clsNodeD
+        Return New clsTreeD().Build(tvD, sFile, If(ndSchema, SchemaTree(New TreeView)), AscW("*"c), AscW("~"c), AscW(":"c), sError)
     End Function
 
     ''' <summary>

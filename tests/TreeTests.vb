@@ -101,10 +101,10 @@ Public Class TreeTests
         Dim sSchema As String = File.ReadAllText(Path.Combine(DefFolder(), "837P.TXT")).Replace("A??*LS*1000A", "A??*ESS*2*References" & vbLf & "REF*00*O*1*Reference*AB" & vbLf & "REF*01*R*ID*2*3*Qualifier" & vbLf & "REF*02*R*AN*1*50*Identification" & vbLf & "A??*ESE" & vbLf & "A??*LS*1000A")
         Dim sDemo As String = File.ReadAllText(DemoFile())
         Dim sError As String = "x"
-        Call New clsTreeD().Build(New TreeView, TempFile(sDemo.Replace("NM1*41*", "REF*XY*AB~NM1*41*")), clsTreeS.BuildSchemaTree(New TreeView, sSchema, "837P"), AscW("*"c), AscW("~"c), AscW(":"c), sError)
+        DocTree(New TreeView, TempFile(sDemo.Replace("NM1*41*", "REF*XY*AB~NM1*41*")), sError, clsTreeS.BuildSchemaTree(New TreeView, sSchema, "837P"))
         Assert.Equal("", sError)
         ' trailing elements left off: the key position is past the last element
-        Call New clsTreeD().Build(New TreeView, TempFile(sDemo.Replace("NM1*41*", "REF*XY~NM1*41*")), clsTreeS.BuildSchemaTree(New TreeView, sSchema, "837P"), AscW("*"c), AscW("~"c), AscW(":"c), sError)
+        DocTree(New TreeView, TempFile(sDemo.Replace("NM1*41*", "REF*XY~NM1*41*")), sError, clsTreeS.BuildSchemaTree(New TreeView, sSchema, "837P"))
         Assert.StartsWith("Segment matching failed." & vbCrLf & "Failed segment:REF*XY", sError)
     End Sub
 
