@@ -278,7 +278,7 @@ Public Class clsTreeS
         msNextLine = ReadNextLine(oReader)
         s2 = ""
         If msNextLine.Length > 0 Then
-            Dim s() As String = msNextLine.Split(CType("*", Char))
+            Dim s() As String = msNextLine.Split("*"c)
             If s.Length > 2 Then
                 If s(0).ToUpper = "A??" AndAlso
                         (s(1).ToUpper = "PRT" Or s(1).ToUpper = "MAP") Then
@@ -358,7 +358,7 @@ Public Class clsTreeS
         'segment node will have print instruction on the end of seg line
         s = ndRoot.PrintInstruction
         If s.Length > 0 Then
-            sp = s.Split(CType("*", Char))
+            sp = s.Split("*"c)
             ' PrintInstruction holds items of 7 '*' fields each, so the field count must be a
             ' multiple of 7. Example: 14 fields give two output lines.
             If sp.Length Mod 7 = 0 Then
@@ -407,7 +407,7 @@ Public Class clsTreeS
 
     'update the print instruction of the node given by the path in the line
     Private Shared Function UpdateNodePrintMap(ByVal ndRoot As clsNodeS, ByVal s As String) As Boolean
-        Dim sp() As String = s.Split(CType("*", Char))
+        Dim sp() As String = s.Split("*"c)
         Dim bOk As Boolean = False
         ' A line must have exactly 8 '*' fields; this is the same layout WritePrintTreeS writes.
         ' Fields 0 and 1 are not read. Fields 2 to 6 are the item and field 7 is the node path.
@@ -422,7 +422,7 @@ Public Class clsTreeS
             ' Integer.Parse then CType to the enum does not check that the value is a defined
             ' FormPrintType. Field 6 must hold at least four comma-separated integers.
             Dim nft As FormPrintType = CType(Integer.Parse(sp(3)), FormPrintType)
-            Dim snd As String() = sp(6).Split(CType(",", Char))
+            Dim snd As String() = sp(6).Split(","c)
             ndRoot.AddPrintItem(sp(2).Trim.ToUpper, nft, sp(4), sp(5), Int32.Parse(snd(0)), _
                             Int32.Parse(snd(1)), Int32.Parse(snd(2)), Int32.Parse(snd(3)))
             Return True
@@ -430,9 +430,9 @@ Public Class clsTreeS
 
 
         ' With exactly 8 fields nItems is always 1, so the loop below handles a single item.
-        Dim nItems As Integer = CInt(CDbl(sp.Length) / 8)
+        Dim nItems As Integer = sp.Length \ 8
         'get node by starting at the root node
-        Dim sndPath() As String = sp(7).Split(CType(",", Char))
+        Dim sndPath() As String = sp(7).Split(","c)
         Dim i As Integer
         Dim nPos As Integer
         Dim nRepeat As Integer
@@ -464,7 +464,7 @@ Public Class clsTreeS
                     nPos = i * 8
                     'set the print instruction
                     'type,p1,p2,size,ls,rs
-                    Dim sPar() As String = sp(nPos + 6).Split(CType(",", Char))
+                    Dim sPar() As String = sp(nPos + 6).Split(","c)
 
 
                     ntype = CType(Integer.Parse(sp(nPos + 3)), FormPrintType)
@@ -492,7 +492,7 @@ Public Class clsTreeS
         '1(table type 1)*UNA
         '2(table type 2)*UNA*7(datbase ddi data type)*1*4
 
-        Dim sp() As String = s.Split(CType("*", Char))
+        Dim sp() As String = s.Split("*"c)
         Dim bOk As Boolean = False
         Dim i As Integer
         Dim ndTarget As clsNodeS
@@ -518,7 +518,7 @@ Public Class clsTreeS
             Throw New Exception("Invalid DB mapping line:" & s)
         End If
 
-        Dim sPaths() As String = sPath.Split(CType(",", Char))
+        Dim sPaths() As String = sPath.Split(","c)
         ndTarget = ndRoot
         Dim nRepeat As Integer
 
@@ -539,11 +539,11 @@ Public Class clsTreeS
 
             Select Case sMaptype
                 ' Type 0 still needs a valid path but adds no mapping.
-                Case CStr(0)
-                Case CStr(1)
+                Case CStr(DbMapType.DbMapNone)
+                Case CStr(DbMapType.DbMapTable)
                     'add table mapping item
                     ndTarget.AddDbTableMapping(sTableOrField)
-                Case CStr(2)
+                Case CStr(DbMapType.DbMapField)
                     ndTarget.AddDbFieldMapping(sTableOrField, FieldType)
                 Case Else
                     Throw New Exception("Invalid db map type:" & sp(2))
@@ -650,7 +650,7 @@ Public Class clsTreeSub
         If nLevel = 0 Then
             Do While Not nd Is Nothing
                 'frest, expand siblings
-                snode = CType(nd, clsNodeD).DnodeSchema.SnodeType
+                snode = nd.DnodeSchema.SnodeType
                 If snode <> SDNode.Segment And snode <> SDNode.DE Then
                     nd.Expand()
                 End If
@@ -682,7 +682,7 @@ Public Class clsTreeSub
         If nLevel = 0 Then
             Do While Not nd Is Nothing
                 'frest, expand siblings
-                snode = CType(nd, clsNodeS).SnodeType
+                snode = nd.SnodeType
                 If snode = SDNode.System Then
                     nd.Expand()
                 End If
@@ -790,7 +790,7 @@ Public Class clsTreeView
 
         ' DnodeSchema must be set on every doc node; EnsureVisible scrolls the schema tree so the
         ' match is in view.
-        mndActiveSma = CType(mndActiveDoc.DnodeSchema, clsNodeS)
+        mndActiveSma = mndActiveDoc.DnodeSchema
         mndActiveSma.BackColor = moActiveSmaColor
         mndActiveSma.EnsureVisible()
 
@@ -807,7 +807,7 @@ Public Class clsTreeView
             mndActiveDoc.BackColor = moNormalDocColor
             ' For a data element node the parent's back colour is reset as well, so such doc nodes
             ' must have a parent.
-            If CType(mndActiveDoc.DnodeSchema, clsNodeS).SnodeType = SDNode.DE Then
+            If mndActiveDoc.DnodeSchema.SnodeType = SDNode.DE Then
                 mndActiveDoc.Parent.BackColor = moNormalDocColor
             End If
             mndActiveDoc = Nothing
