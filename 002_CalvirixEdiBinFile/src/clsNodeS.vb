@@ -695,17 +695,17 @@ Public Class clsNodeS
                 ' its usage, and SetNodeImage leaves DE nodes alone.
                 Select Case mnUsage
                     Case Usage.Required
-                        Me.ImageKey = "de"
-                        Me.SelectedImageKey = "de"
+                        Me.ImageKey = consSmaDeRequired
+                        Me.SelectedImageKey = consSmaDeRequired
                     Case Usage.IsOptional
-                        Me.ImageKey = "deoptional"
-                        Me.SelectedImageKey = "deoptional"
+                        Me.ImageKey = consSmaDeOptional
+                        Me.SelectedImageKey = consSmaDeOptional
                     Case Usage.Relational
-                        Me.ImageKey = "derelational"
-                        Me.SelectedImageKey = "derelational"
+                        Me.ImageKey = consSmaDeRelational
+                        Me.SelectedImageKey = consSmaDeRelational
                     Case Usage.NotUsed
-                        Me.ImageKey = "denotused"
-                        Me.SelectedImageKey = "denotused"
+                        Me.ImageKey = consSmaDeNotUsed
+                        Me.SelectedImageKey = consSmaDeNotUsed
                     Case Else
                         Throw New modDef.AppEdiBinIllogicEx("clsNodeS.Setup-invalid rule:" & sLine)
                 End Select
@@ -790,19 +790,19 @@ Public Class clsNodeS
         Select Case mnNodeType
             Case SDNode.System, SDNode.Root
                 If Me.IsExpanded Then
-                    Me.ImageKey = "open"
-                    Me.SelectedImageKey = "open"
+                    Me.ImageKey = consOpen
+                    Me.SelectedImageKey = consOpen
                 Else
-                    Me.ImageKey = "closed"
-                    Me.SelectedImageKey = "closed"
+                    Me.ImageKey = consClosed
+                    Me.SelectedImageKey = consClosed
                 End If
             Case SDNode.Segment
                 If Me.IsExpanded Then
-                    Me.ImageKey = "openschema"
-                    Me.SelectedImageKey = "openschema"
+                    Me.ImageKey = consSmaOpen
+                    Me.SelectedImageKey = consSmaOpen
                 Else
-                    Me.ImageKey = "closedschema"
-                    Me.SelectedImageKey = "closedschema"
+                    Me.ImageKey = consSmaClosed
+                    Me.SelectedImageKey = consSmaClosed
                 End If
         End Select
     End Sub
