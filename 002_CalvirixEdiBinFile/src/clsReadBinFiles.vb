@@ -339,14 +339,14 @@ Public Class clsReadBinFiles
                 DecodeBuffer(maBuffer, 128, nKey)
                 Dim oTemplateFile As New clsTemplateFile
                 If (Chr(maBuffer(0)) = "F"c) And (Chr(maBuffer(1)) = "F"c) Then oTemplateFile.bActive = True Else oTemplateFile.bActive = False
-                Dim nBlocks() As String = ConvertString(2, 80).Split("*"c)
+                Dim asBlocks() As String = ConvertString(2, 80).Split("*"c)
                 oTemplateFile.nOffset = ConvertInt32(114)
                 oTemplateFile.nSize = ConvertInt32(118)
 
-                oTemplateFile.sName = nBlocks(0).Trim
-                oTemplateFile.sKeyName = nBlocks(0).Trim.ToUpper
-                If nBlocks.Length > 1 Then
-                    oTemplateFile.sDescription = nBlocks(1).Trim
+                oTemplateFile.sName = asBlocks(0).Trim
+                oTemplateFile.sKeyName = asBlocks(0).Trim.ToUpper
+                If asBlocks.Length > 1 Then
+                    oTemplateFile.sDescription = asBlocks(1).Trim
                 Else
                     oTemplateFile.sDescription = ""
                 End If
@@ -527,12 +527,12 @@ Public Class clsReadBinFiles
                 DecodeBuffer(maBuffer, 128, nKey)
                 Dim oFile As New clsDefFile
                 If (Chr(maBuffer(0)) = "F"c) And (Chr(maBuffer(1)) = "F"c) Then oFile.bActive = True Else oFile.bActive = False
-                Dim nBlocks() As String = ConvertString(2, 80).Split("*"c)
+                Dim asBlocks() As String = ConvertString(2, 80).Split("*"c)
                 oFile.nOffset = ConvertInt32(114)
                 oFile.nSize = ConvertInt32(118)
-                oFile.sName = nBlocks(0)
-                oFile.sKeyName = UCase(nBlocks(0))
-                If nBlocks.Length > 1 Then oFile.sDescription = nBlocks(1).Trim Else oFile.sDescription = ""
+                oFile.sName = asBlocks(0)
+                oFile.sKeyName = UCase(asBlocks(0))
+                If asBlocks.Length > 1 Then oFile.sDescription = asBlocks(1).Trim Else oFile.sDescription = ""
                 moFiles.Add(oFile.sKeyName, oFile)
             Next
             bRet = True

@@ -96,7 +96,7 @@ Public Class clsWriteBinFile
  
     Dim aBuffer() As Byte
     Dim oDM As DictionaryEntry
-    Dim nOffset, i, nPadding, nBufferUsed As Integer
+    Dim nFile, i, nPadding, nBufferUsed As Integer
 
     msWorkingDir = msWorkingDir.Trim
     If Directory.Exists(msWorkingDir) = False Then
@@ -129,7 +129,6 @@ Public Class clsWriteBinFile
       ReDim aBuffer(511)
       ' Offsets count from the start of the file, so the first body starts after the 256-byte
       ' header slot. The header is written last, once size and count are known.
-      nBufferUsed = 256
       oWriter.Write(aBuffer, 0, 256)
       nBufferUsed = 256
       mnFileCount = 0
@@ -159,11 +158,11 @@ Public Class clsWriteBinFile
       End If
 
       'write toc information
-      For nOffset = 0 To mnFileCount - 1
+      For nFile = 0 To mnFileCount - 1
         ' Table entry: bytes 0 and 1 hold the type mark, bytes 2 to 81 the space-padded name,
         ' offset at 114, size at 118, all XORed with the key. Other bytes are random filler.
         RandomBuffer(aBuffer, 128)
-        If aFiles(nOffset).nType = 1 Then
+        If aFiles(nFile).nType = 1 Then
           aBuffer(0) = 70
         Else
           aBuffer(0) = 68
@@ -173,11 +172,11 @@ Public Class clsWriteBinFile
           aBuffer(2 + i) = 32
         Next
         ' Only names up to 80 characters stay within the padded name field.
-        For i = 0 To aFiles(nOffset).sName.Length - 1
-          aBuffer(2 + i) = Asc(aFiles(nOffset).sName.Chars(i))
+        For i = 0 To aFiles(nFile).sName.Length - 1
+          aBuffer(2 + i) = Asc(aFiles(nFile).sName.Chars(i))
         Next
-        WriteInt32(aFiles(nOffset).nOffset, aBuffer, 114)
-        WriteInt32(aFiles(nOffset).nSize, aBuffer, 118)
+        WriteInt32(aFiles(nFile).nOffset, aBuffer, 114)
+        WriteInt32(aFiles(nFile).nSize, aBuffer, 118)
         EncodeBuffer(aBuffer, 128, constKey)
         oWriter.Write(aBuffer, 0, 128)
       Next
@@ -338,7 +337,7 @@ Public Class clsWriteBinFile
 
     moFiles.Clear()
     For Each oRS In moDocs
-      CreateFileSet0(msWorkingDir + "\" + oRS.Value, "")
+      AddSegmentFiles(msWorkingDir + "\" + oRS.Value, "")
     Next
   End Sub
 
@@ -347,7 +346,7 @@ Public Class clsWriteBinFile
   ''' it includes later. Because it is passed by value, an included file's prefix does not come
   ''' back.
   ''' </summary>
-  Private Sub CreateFileSet0(ByVal sFile As String, ByVal sPrefix As String)
+  Private Sub AddSegmentFiles(ByVal sFile As String, ByVal sPrefix As String)
     Dim oFile As System.IO.StreamReader
     Dim sIn As String
     Dim aLine() As String
@@ -374,14 +373,14 @@ Public Class clsWriteBinFile
       sIn = sIn.Trim
       If sIn.Length > 0 AndAlso sIn.Substring(0, 1) <> ";" _
            Then
-        aLine = sIn.Split(CChar("*"))
+        aLine = sIn.Split("*"c)
         Select Case aLine(0)
           Case "???"
             Select Case aLine(1).ToUpper
               Case "PREFIX"
                 sPrefix = aLine(2)
               Case "FILE"
-                CreateFileSet0(msWorkingDir & "\" & aLine(2), sPrefix)
+                AddSegmentFiles(msWorkingDir & "\" & aLine(2), sPrefix)
               Case "ON"
               Case "OFF"
               Case "DESCRIPTION"
