@@ -10,10 +10,10 @@ Public Class clsTreeD
     Private ndS As clsNodeS 'current schema node
     Private mndSystemLoop As clsNodeD
     ''' <summary>
-    ''' The current segment split on the element delimiter. ma(0) is the segment code and ma(i) is
-    ''' element i.
+    ''' The current segment split on the element delimiter. maElements(0) is the segment code and
+    ''' maElements(i) is element i.
     ''' </summary>
-    Private ma() As String
+    Private maElements() As String
     Private mbDebug As Boolean
     Private moTrace As clsTrace
     Private mnFormX As Integer
@@ -80,7 +80,7 @@ Public Class clsTreeD
         'pop the node of the stack for next segment
 
         Dim ndDRoot As clsNodeD
-        Dim [oF] As clsEdiFileIO
+        Dim oFile As clsEdiFileIO
         Dim sSegment As String
 
         moStackS = New Stack
@@ -109,18 +109,18 @@ Public Class clsTreeD
             tvD.Nodes.Add(ndDRoot)
             mndSystemLoop = ndDRoot
             PushNode()
-            [oF] = New clsEdiFileIO()
+            oFile = New clsEdiFileIO()
             ' If Open returns zero or less, nothing is read. The tree then holds only the root and
             ' sError stays empty.
-            If [oF].Open(sFile, cSelimiter) > 0 Then
+            If oFile.Open(sFile, cSelimiter) > 0 Then
                 Do
-                    sSegment = [oF].GetSegment
+                    sSegment = oFile.GetSegment
                     If sSegment Is Nothing Then
                         Exit Do
                     End If
                     ' Trim drops surrounding white space such as line breaks between segments
                     ' before the split.
-                    ma = sSegment.Trim.Split(cDelimiter)
+                    maElements = sSegment.Trim.Split(cDelimiter)
                     ' Once msError is set, no further matching is tried. The failing segment and
                     ' every segment after it become error nodes under the root.
                     If msError.Length = 0 Then
@@ -283,8 +283,8 @@ Public Class clsTreeD
         '2. Segment code="XXX" and key="" which matches all segments
         Dim nRows As Integer
 
-        If (ma(0) = ndS.NodeId) AndAlso _
-           (MatchSegmentKey(ndS, ma(1), cCelimiter)) AndAlso _
+        If (maElements(0) = ndS.NodeId) AndAlso _
+           (MatchSegmentKey(ndS, maElements(1), cCelimiter)) AndAlso _
            (ndS.RepeatOk(mndSystemLoop)) Then
             MatchSegment = Result.Matched
             BuildSegmentNode(ndDocParent, ndS)
@@ -292,9 +292,9 @@ Public Class clsTreeD
             '2. Segment code="XXX" and key="" 
             '   This wildcard segment matches everything EXCEPT structure codes
             '   such as IEA, GE, or SE
-            If (ma(0) = "IEA") Or _
-               (ma(0) = "GE") Or _
-               (ma(0) = "SE") Then
+            If (maElements(0) = "IEA") Or _
+               (maElements(0) = "GE") Or _
+               (maElements(0) = "SE") Then
                 MatchSegment = Result.NotMatched
             Else
                 MatchSegment = Result.Matched
@@ -328,7 +328,7 @@ Public Class clsTreeD
             MatchLoop = Result.Failed
         Else
             MatchLoop = Result.NotMatched
-            If (ma(0) = ndSma.NodeId) AndAlso _
+            If (maElements(0) = ndSma.NodeId) AndAlso _
                         (MatchLoopKey(ndS)) Then
                 PushNode()
                 ' Pushing before building saves the loop schema node and the enclosing document
@@ -362,13 +362,14 @@ Public Class clsTreeD
         Dim ndDma As clsNodeD
         Dim ndDma2 As clsNodeD
 
-        ' Only an HL segment can open an HL level. ma(3) is the element that selects which child
-        ' variant (level) applies. The first variant whose key matches and can still repeat wins.
-        If ma(0) <> "HL" Then Return Result.NotMatched
+        ' Only an HL segment can open an HL level. maElements(3) is the element that selects which
+        ' child variant (level) applies. The first variant whose key matches and can still repeat
+        ' wins.
+        If maElements(0) <> "HL" Then Return Result.NotMatched
 
         ndSma = ndS.FirstNode
         Do Until ndSma Is Nothing
-            If MatchKey(ndSma, ma(3), cCelimiter) AndAlso _
+            If MatchKey(ndSma, maElements(3), cCelimiter) AndAlso _
                (ndSma.RepeatOk(mndSystemLoop)) Then
                 PushNode()
                 ndDma = BuildSystemNode(ndDocParent, ndS)
@@ -390,7 +391,6 @@ Public Class clsTreeD
         Dim ndDma As clsNodeD
         Dim ndDma2 As clsNodeD
         Dim nKeyDEPosition As Short
-        Dim nKeySegmentPosition As Short
 
         If ndS.FirstNode Is Nothing Then Return Result.NotMatched
 
@@ -400,16 +400,15 @@ Public Class clsTreeD
         ' Only the first segment of the first variant is checked against the segment code. After
         ' that, the variants are told apart by the key element at KeyDEPosition.
         If (ndSma.SnodeType <> SDNode.Segment) Or _
-           (ndSma.NodeId <> ma(0)) Then Return Result.NotMatched
+           (ndSma.NodeId <> maElements(0)) Then Return Result.NotMatched
 
         nKeyDEPosition = ndS.KeyDEPosition
-        nKeySegmentPosition = ndS.KeySegmentPosition
 
         ndSma = ndS.FirstNode
         Do Until ndSma Is Nothing
             ' As in MatchLoopKey, a key position past the last element never matches.
-            If nKeyDEPosition <= UBound(ma) AndAlso _
-               MatchKey(ndSma, ma(nKeyDEPosition), cCelimiter) AndAlso _
+            If nKeyDEPosition <= UBound(maElements) AndAlso _
+               MatchKey(ndSma, maElements(nKeyDEPosition), cCelimiter) AndAlso _
                (ndSma.RepeatOk(mndSystemLoop)) Then
                 PushNode()
                 ndDma = BuildSystemNode(ndDocParent, ndS)
@@ -430,7 +429,6 @@ Public Class clsTreeD
         Dim ndSma As clsNodeS
         Dim ndDma As clsNodeD
         Dim nKeyDEPosition As Integer
-        Dim nKeySegmentPosition As Integer
 
         ndSma = ndS.FirstNode
         If ndSma Is Nothing Then Return Result.NotMatched
@@ -438,12 +436,11 @@ Public Class clsTreeD
         ' A single keyed segment opens no level, so nothing is pushed and ndS stays put. MatchNode
         ' likewise skips the repeat check for ESS.
         If (ndSma.SnodeType <> SDNode.Segment) Or _
-           (ndSma.NodeId <> ma(0)) Then Return Result.NotMatched
+           (ndSma.NodeId <> maElements(0)) Then Return Result.NotMatched
 
-        nKeySegmentPosition = ndS.KeySegmentPosition
         nKeyDEPosition = ndS.KeyDEPosition
         Do Until ndSma Is Nothing
-            If nKeyDEPosition <= UBound(ma) AndAlso MatchKey(ndSma, ma(nKeyDEPosition), cCelimiter) Then
+            If nKeyDEPosition <= UBound(maElements) AndAlso MatchKey(ndSma, maElements(nKeyDEPosition), cCelimiter) Then
                 ndDma = BuildSystemNode(ndDocParent, ndS)
                 BuildSegmentNode(ndDma, ndSma)
                 Return Result.Matched
@@ -523,15 +520,15 @@ Public Class clsTreeD
         ' The node text is the segment code. Elements pair with schema children in order. Elements
         ' beyond the last schema child get no node, and schema children beyond the last element
         ' get none either.
-        ndDma = New clsNodeD(ndSchema, ma(0))
+        ndDma = New clsNodeD(ndSchema, maElements(0))
         ndDocParent.Nodes.Add(ndDma)
 
         ndSma1 = ndSchema.FirstNode
-        For i = 1 To UBound(ma)
+        For i = 1 To UBound(maElements)
             If ndSma1 Is Nothing Then
                 Exit For
             End If
-            ndDma1 = New clsNodeD(ndSma1, ma(i))
+            ndDma1 = New clsNodeD(ndSma1, maElements(i))
             If ndSma1 IsNot Nothing Then
                 ndSma1 = ndSma1.NextNode
             End If
@@ -546,7 +543,7 @@ Public Class clsTreeD
         If ndErrorRoot IsNot Nothing Then
             ' Error nodes hang directly under the root and reuse the root's schema node. Their
             ' text is the segment code followed by "???".
-            ndDma = New clsNodeD(ndErrorRoot.DnodeSchema, ma(0) & " ???")
+            ndDma = New clsNodeD(ndErrorRoot.DnodeSchema, maElements(0) & " ???")
             ndErrorRoot.Nodes.Add(ndDma)
             ndDma.SetErrorNodeIcon(sSegment)
         End If
@@ -596,10 +593,10 @@ Public Class clsTreeD
         MatchLoopKey = False
         If ndS.Key.Length = 0 Then
             MatchLoopKey = True
-        ElseIf UBound(ma) < ndS.KeyDEPosition Then
+        ElseIf UBound(maElements) < ndS.KeyDEPosition Then
             MatchLoopKey = False
         Else
-            If ma(ndS.KeyDEPosition) = ndS.Key Then
+            If maElements(ndS.KeyDEPosition) = ndS.Key Then
                 MatchLoopKey = True
             End If
         End If
@@ -727,9 +724,7 @@ Public Class clsTreeD
                             ByVal ndS As clsNodeS, _
                             ByVal sScope As String, _
                             ByVal nTableOffset As Integer)
-        Dim oEntry As DictionaryEntry
         Dim oItem As PrintField
-        Dim oInstP As FormPrintInstruction
         Dim oInst As FormPrintInstruction
 
         If (ndD Is Nothing) Or (ndS Is Nothing) Then Exit Sub
@@ -746,7 +741,6 @@ Public Class clsTreeD
                         SetPrintArea(oItem, nTableOffset, oInst.mnPrintX, oInst.mnPrintY, oInst.mnPrintW, oInst.mnPrintH) 'mnFormX. mnFormY
                         oItem.sData = FormatString(ndD.DnodeValue, oInst.sPrintData)
                     Case FormPrintType.FormPrintSelect
-                        oInstP = oEntry.Value
                         If oInst.sKey.Trim.ToUpper = ndD.DnodeValue.Trim.ToUpper Then
                             oItem = New PrintField()
                             SetPrintArea(oItem, nTableOffset, oInst.mnPrintX, oInst.mnPrintY, oInst.mnPrintW, oInst.mnPrintH) 'mnFormX. mnFormY
@@ -797,7 +791,7 @@ Public Class clsTreeD
                 ' last row, all integers. A wrong count returns False at once, so the loop prints
                 ' as a plain loop. If there are several table-start instructions, the last valid
                 ' one wins.
-                sParam = oInst.sPrintData.Split(CChar(","))
+                sParam = oInst.sPrintData.Split(","c)
                 If sParam.Length <> 4 Then
                     MsgBox("Unknown table start value:" & oInst.sPrintData, MsgBoxStyle.Critical)
                     Exit Function
@@ -818,14 +812,14 @@ Public Class clsTreeD
         Return (bRet)
     End Function
 
-    Private Sub SetPrintArea(ByVal [oF] As PrintField, _
+    Private Sub SetPrintArea(ByVal oItem As PrintField, _
                              ByVal nTableOffset As Integer, _
                              ByVal x As Integer, _
                              ByVal y As Integer, _
                              ByVal w As Integer, _
                              ByVal h As Integer)
 
-        With [oF]
+        With oItem
             .nX = x
             .nY = y
             .nW = w
@@ -949,7 +943,7 @@ Public Class clsTreeD
         If n < 0 Then
             sRet = "$" & sMoney & ".00"
         Else
-            x = sMoney.Split(CChar("."))
+            x = sMoney.Split("."c)
             sRet = "$" & x(0) & "." & (x(1) & "00").Substring(0, 2)
         End If
         Return sRet
@@ -966,7 +960,7 @@ Public Class clsTreeD
         If moVariables.Contains(sKey) Then
             MsgBox("Duplicate variable:" & sKey)
         Else
-            x = oInst.sPrintData.ToUpper().Split(CChar(","))
+            x = oInst.sPrintData.ToUpper().Split(","c)
             If x.Length <> 2 Then
                 MsgBox("Invalid variable format string:" & oInst.sKey)
             Else
