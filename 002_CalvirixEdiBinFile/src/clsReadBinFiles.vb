@@ -127,16 +127,16 @@ Public Class clsReadBinFiles
             Dim sKey As String = sBin.ToUpper
             Dim oTmp As DictionaryEntry
             Dim oTemplateFile As clsTemplateFile
-            Dim oHtp As New Hashtable
+            Dim oKeysToRemove As New Hashtable
             Dim n As Integer = 0
             For Each oTmp In moTemplateFiles
                 oTemplateFile = CType(oTmp.Value, clsTemplateFile)
                 If oTemplateFile.sBinFile.ToUpper = sKey Then
                     n += 1
-                    oHtp.Add("K" & n.ToString, oTemplateFile.sKeyName)
+                    oKeysToRemove.Add("K" & n.ToString, oTemplateFile.sKeyName)
                 End If
             Next
-            For Each oTmp In oHtp
+            For Each oTmp In oKeysToRemove
 
                 Try
                     moTemplateFiles.Remove(CType(oTmp.Value, String))
