@@ -187,10 +187,10 @@ Public Class FMain
         Application.Exit()
     End Sub
 
-    Private Sub ToolBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuViewToolBar.Click
+    Private Sub mnuViewToolBar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuViewToolBar.Click
         Me.tb.Visible = Me.mnuViewToolBar.Checked
     End Sub
-    Private Sub StatusBarToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuViewStatusBar.Click
+    Private Sub mnuViewStatusBar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuViewStatusBar.Click
         Me.sb.Visible = Me.mnuViewStatusBar.Checked
     End Sub
 
@@ -228,7 +228,7 @@ Public Class FMain
         LayoutMdi(MdiLayout.Cascade)
     End Sub
 
-    Private Sub TileVerticleToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TileVerticalToolStripMenuItem.Click
+    Private Sub TileVerticalToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TileVerticalToolStripMenuItem.Click
         LayoutMdi(MdiLayout.TileVertical)
     End Sub
 
