@@ -229,14 +229,14 @@ Public Class FDoc
         ' Components are matched to sub-element definitions by position. Missing trailing
         ' components show blank, and extra ones are not listed. For example, "A:B" against three
         ' definitions gives A, B and an empty cell.
-        Dim sDpath As String() = ndD.DnodeValue.Split(mcCelimiter)
+        Dim asComponents As String() = ndD.DnodeValue.Split(mcCelimiter)
         Dim lvi As ListViewItem
         Dim oD As clsSubDE
         For inx As Integer = 0 To ndS.moSubDE.Count - 1
             oD = ndS.moSubDE.Item(inx)
             lvi = New ListViewItem(oD.nIndex.ToString)
-            If inx < sDpath.Length Then
-                lvi.SubItems.Add(sDpath(inx))
+            If inx < asComponents.Length Then
+                lvi.SubItems.Add(asComponents(inx))
             Else
                 lvi.SubItems.Add("")
             End If
@@ -264,31 +264,30 @@ Public Class FDoc
                 Select Case ndS.SnodeSystemType
                     Case SDNodeSystem.LS
                         Dim oLvi As ListViewItem
-                        Dim oPath As clsNodeS = ndS
                         oLvi = New ListViewItem("1")
-                        oLvi.SubItems.Add(oPath.Description & " (" & oPath.LoopName & ")")
-                        oLvi.SubItems.Add(oPath.Usage.ToString)
-                        oLvi.SubItems.Add(oPath.Key)
-                        oLvi.SubItems.Add(oPath.FieldMinLength.ToString)
-                        oLvi.SubItems.Add(oPath.FieldMaxLen.ToString)
+                        oLvi.SubItems.Add(ndS.Description & " (" & ndS.LoopName & ")")
+                        oLvi.SubItems.Add(ndS.Usage.ToString)
+                        oLvi.SubItems.Add(ndS.Key)
+                        oLvi.SubItems.Add(ndS.FieldMinLength.ToString)
+                        oLvi.SubItems.Add(ndS.FieldMaxLen.ToString)
                         lvS.Items.Add(oLvi)
                     Case Else
                 End Select
             Case SDNode.Segment
                 ' Rows are numbered from 1 to match element positions within the segment.
                 Dim inx As Integer = 1
-                Dim ofs As clsNodeS = ndS.FirstNode
+                Dim ndChild As clsNodeS = ndS.FirstNode
                 Dim oLvi As ListViewItem
-                While Not ofs Is Nothing
+                While Not ndChild Is Nothing
                     oLvi = New ListViewItem(inx.ToString)
-                    oLvi.SubItems.Add(ofs.Description)
-                    oLvi.SubItems.Add(ofs.Usage.ToString)
-                    oLvi.SubItems.Add(ofs.DeDataType.ToString)
-                    oLvi.SubItems.Add(ofs.FieldMinLength.ToString)
-                    oLvi.SubItems.Add(ofs.FieldMaxLen.ToString)
+                    oLvi.SubItems.Add(ndChild.Description)
+                    oLvi.SubItems.Add(ndChild.Usage.ToString)
+                    oLvi.SubItems.Add(ndChild.DeDataType.ToString)
+                    oLvi.SubItems.Add(ndChild.FieldMinLength.ToString)
+                    oLvi.SubItems.Add(ndChild.FieldMaxLen.ToString)
 
                     lvS.Items.Add(oLvi)
-                    ofs = ofs.NextNode
+                    ndChild = ndChild.NextNode
                     inx = inx + 1
                 End While
                 ' Sizes the columns only once per document, so later widths set by the user are
@@ -364,9 +363,7 @@ Public Class FDoc
         sTree = sTree & ndRoot.Text()
         ' Each node must have a schema node. A missing one throws, and PrintDocument then discards
         ' the whole output, not just this line.
-        Dim sHLtype As String = ndRoot.DnodeSchema.Text
-
-        sTree = sTree & " [" & sHLtype & "]" & vbCrLf
+        sTree = sTree & " [" & ndRoot.DnodeSchema.Text & "]" & vbCrLf
 
 
         ndd = ndRoot.FirstNode
