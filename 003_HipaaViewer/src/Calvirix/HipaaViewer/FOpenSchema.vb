@@ -35,18 +35,18 @@ Public Class FOpenSchema
                 If UBound(buf) > 0 Then
                     schemaDesc = Trim(buf(1))
                 End If
-                Dim bShow As Boolean = True
+                Dim bInactive As Boolean = True
                 If UBound(buf) > 1 Then
                     ' Only flag "FF" marks a usable template: it gets black text and Tag "FF",
                     ' which Select_Click requires. Any other entry is grey and tagged "DD".
                     If buf(2) = "FF" Then
-                        bShow = False
+                        bInactive = False
                     End If
                 End If
                 lvItem = New ListViewItem(fileName, i - 1)
                 lvItem.ImageIndex = 0
                 lvItem.SubItems.Add(schemaDesc)
-                If bShow = True Then
+                If bInactive = True Then
                     lvItem.ForeColor = Color.Gray
                     lvItem.Tag = "DD"
                 Else

@@ -163,11 +163,11 @@ Public Class clsHL
             nodC = nodC.NextNode
             ' HL04 is reduced to "1" when positive and "0" when empty, zero or negative.
             If nodC.Text = "" Then
-                maHL(n).sChild = CStr(0)
+                maHL(n).sChild = "0"
             ElseIf CInt(nodC.Text) > 0 Then
-                maHL(n).sChild = CStr(1)
+                maHL(n).sChild = "1"
             Else
-                maHL(n).sChild = CStr(0)
+                maHL(n).sChild = "0"
             End If
             ' The label uses the first NM1 name found anywhere under this level's group.
             maHL(n).sText = "(" & FindName(nd) & ") " & nd.Text
@@ -259,7 +259,7 @@ Public Class clsHL
                 nd = ndRoot.Nodes.Add(maHL(n).sText)
                 SetNodeIcon(nd)
                 maHL(n).sParent = ""
-                maHL(n).sChild = CStr(0)
+                maHL(n).sChild = "0"
                 nd.Tag = maHL(n).sId & "*" & maHL(n).sParent & "*" & maHL(n).sKey & "*" & maHL(n).sChild
             End If
         Next
