@@ -190,11 +190,9 @@ Namespace HipaaViewer
                 If StrComp(maHL(i).sParent, "") = 0 Then
                     ndHL1 = ndRoot.Nodes.Add(maHL(i).sText)
                     ndHL1.Expand()
-                    ' save current node index
-                    j = i
                     ' Tag layout is id*parent*key*child, and GetHlId reads the first field back.
-                    ndHL1.Tag = maHL(j).sId & "*" & maHL(j).sParent & "*" & maHL(j).sKey & "*" & maHL(j).sChild
-                    maHL(j).bOrphan = False
+                    ndHL1.Tag = maHL(i).sId & "*" & maHL(i).sParent & "*" & maHL(i).sKey & "*" & maHL(i).sChild
+                    maHL(i).bOrphan = False
                     ' Each entry has one parent and ids are unique here, so an entry is reached
                     ' once. Entries in a parent cycle are never reached and stay orphans.
                     BuildTree(ndHL1)
@@ -229,7 +227,7 @@ Namespace HipaaViewer
 
         Private Sub BuildTree(ByVal ndRoot As System.Windows.Forms.TreeNode)
             Dim ndHL As System.Windows.Forms.TreeNode
-            Dim i, j As Short
+            Dim i As Short
             Dim sId As String
 
             sId = GetHlId(ndRoot)
@@ -238,10 +236,8 @@ Namespace HipaaViewer
                 If StrComp(maHL(i).sParent, sId) = 0 Then
                     ndHL = ndRoot.Nodes.Add(maHL(i).sText)
                     ndHL.Expand()
-                    ' save current node index
-                    j = i
-                    ndHL.Tag = maHL(j).sId & "*" & maHL(j).sParent & "*" & maHL(j).sKey & "*" & maHL(j).sChild
-                    maHL(j).bOrphan = False
+                    ndHL.Tag = maHL(i).sId & "*" & maHL(i).sParent & "*" & maHL(i).sKey & "*" & maHL(i).sChild
+                    maHL(i).bOrphan = False
                     BuildTree(ndHL)
                 End If
             Next i
@@ -263,25 +259,23 @@ Namespace HipaaViewer
             Dim bDone As Boolean
             Dim i As Short
             Dim ndHL As System.Windows.Forms.TreeNode
-            Dim j As Integer
 
             bDone = False
             For i = 0 To nHL - 1
-                j = i
                 ' Descendants of an orphan were never placed either, so they all appear flat at
                 ' this level.
-                If maHL(j).bOrphan Then
+                If maHL(i).bOrphan Then
                     If Not bDone Then
                         bDone = True
                         MsgBox("There are node(s) with unknown parent." & vbCrLf & "These node(s) are saved as the top level HL nodes.", MsgBoxStyle.Information Or MsgBoxStyle.OKOnly)
                     End If
-                    ndHL = ndRoot.Nodes.Add(maHL(j).sText)
+                    ndHL = ndRoot.Nodes.Add(maHL(i).sText)
                     ndHL.Expand()
-                    maHL(j).sParent = ""
+                    maHL(i).sParent = ""
                     ' Parent cleared and child code forced to "0" so the tag matches the node's
                     ' new top-level position.
-                    maHL(j).sChild = "0"
-                    ndHL.Tag = maHL(j).sId & "*" & maHL(j).sParent & "*" & maHL(j).sKey & "*" & maHL(j).sChild
+                    maHL(i).sChild = "0"
+                    ndHL.Tag = maHL(i).sId & "*" & maHL(i).sParent & "*" & maHL(i).sKey & "*" & maHL(i).sChild
                 End If
             Next i
 

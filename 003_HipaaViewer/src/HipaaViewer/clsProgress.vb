@@ -11,7 +11,6 @@ Friend Class clsProgress
             ' Refresh repaints at once, so the new status shows while the caller keeps working.
             moWin.Refresh()
             moWin.BringToFront()
-            Dim psingSeconds As Single = Microsoft.VisualBasic.DateAndTime.Timer
         End Set
     End Property
     Public Sub Show()

@@ -27,7 +27,7 @@ Friend Class clsTreeD
 	''' </summary>
 	Private nSegmentCount As Integer = 0
     Private msSegment As String
-    Private ma() As String
+    Private maElements() As String
     Private moProgress As clsProgress
     Private moTrace As clsTrace
 
@@ -126,10 +126,10 @@ Friend Class clsTreeD
             moParser.bSegTrigger = True
             ' The whole file is read into one string before parsing starts.
             Dim oStreamReader As New StreamReader(sFile)
-            Dim sProgress As String = oStreamReader.ReadToEnd
+            Dim sData As String = oStreamReader.ReadToEnd
             oStreamReader.Close()
             moProgress.Status = "Parsing EDI document ..."
-            moParser.ParseData(sProgress)
+            moParser.ParseData(sData)
             moParser.EndData()
 
             'If no segment was detected or excape
@@ -177,10 +177,10 @@ Friend Class clsTreeD
 
         'Parse a segment and find coresponding schema node.
         msSegment = sSegment
-        ' ma(0) is the segment tag. With "*" as delimiter, "NM1*IL*1" gives ma = {"NM1","IL","1"}.
-        ma = Split(Trim(sSegment), msDelimiter)
+        ' maElements(0) is the segment tag. With "*" as delimiter, "NM1*IL*1" gives maElements = {"NM1","IL","1"}.
+        maElements = Split(Trim(sSegment), msDelimiter)
 
-        If ma(0) = "HL" Then
+        If maElements(0) = "HL" Then
         End If
         ' Once an error is set, later segments are not matched and each one goes under the error
         ' root.
@@ -189,7 +189,7 @@ Friend Class clsTreeD
             'Additional processing for the frist segment
             If nSegmentCount = 1 Then
                 'Skip highlevel loop node for ISA loop or GS loop
-                Select Case ma(0)
+                Select Case maElements(0)
                     ' The first segment decides how deep to start in the schema. ISA starts one
                     ' level down. GS goes down and takes the second child. ST does this again one
                     ' level lower.
@@ -284,12 +284,12 @@ Friend Class clsTreeD
     'A whole segment (This is somewhat similir to LoopMatch function.)
     Private Function MatchSegment(ByVal ndDocParent As clsNodeD) As MatchCode
         ' An exact tag match builds the segment under the current document loop.
-        If ma(0) = ndS.NodeId Then
+        If maElements(0) = ndS.NodeId Then
             MatchSegment = MatchCode.inMatched
             BuildDnode(ndDocParent, ndS)
         ElseIf ndS.NodeId = "XXX" Then
             'It ignores TA1 segment, because it is only a way to respose.
-            If ma(0) = "IEA" Or ma(0) = "GE" Or ma(0) = "SE" Then
+            If maElements(0) = "IEA" Or maElements(0) = "GE" Or maElements(0) = "SE" Then
                 MatchSegment = MatchCode.innoMatch
             Else
                 MatchSegment = MatchCode.inMatched
@@ -325,7 +325,7 @@ Friend Class clsTreeD
         End If
         Dim ndDocLoop As clsNodeD
         'Start matching
-        If ma(0) = ndFirstChild.NodeId Then
+        If maElements(0) = ndFirstChild.NodeId Then
             'THIS IS A LOOP MATCHED CASE.
             PushNode()
 
@@ -359,7 +359,7 @@ Friend Class clsTreeD
     Private Function MatchHL(ByRef ndDocParent As clsNodeD) As MatchCode
 
         'If the tag of a parse segment is not HL, then exit immediately.
-        If ma(0) <> "HL" Then
+        If maElements(0) <> "HL" Then
             Return MatchCode.innoMatch
         End If
 
@@ -370,7 +370,7 @@ Friend Class clsTreeD
         ndFirstChild = ndS.FirstNode  'Pick first choice
         Do Until ndFirstChild Is Nothing
 
-            If MatchKey(ndFirstChild, ma(3)) Then
+            If MatchKey(ndFirstChild, maElements(3)) Then
                 ' If this alternative cannot repeat any more, the next sibling is tried.
                 If ndFirstChild.RepeatOk Then
                     '---Head loop does have repeat and it is counted.
@@ -407,23 +407,21 @@ Friend Class clsTreeD
         'Get the 1st segment
         Dim ndFirstChild As clsNodeS = ndS.FirstNode.FirstNode
         If ndFirstChild Is Nothing Then Return MatchCode.innoMatch
-        If Not (ndFirstChild.SnodeType = clsNodeS.NodeSchema.SnodeSmaSegment And ndFirstChild.NodeId = ma(0)) Then
+        If Not (ndFirstChild.SnodeType = clsNodeS.NodeSchema.SnodeSmaSegment And ndFirstChild.NodeId = maElements(0)) Then
             'Since it it only looping, the 1st segment should be matched
             Return MatchCode.innoMatch
         End If
 
         'Note: This engine does not support the presente of loop nodes under conditional loop.
 
-        Dim nSegmentPosition As Short
         Dim nKeyPosition As Short
         'Find a matched schema node by matching segment key and schema node key
         nKeyPosition = ndS.KeyDEPosition
-        nSegmentPosition = ndS.KeySegmentPosition
         ndFirstChild = ndS.FirstNode
         Do Until ndFirstChild Is Nothing
             ' The key element index comes from the schema. The segment must have at least that
             ' many elements.
-            If MatchKey(ndFirstChild, ma(nKeyPosition)) Then
+            If MatchKey(ndFirstChild, maElements(nKeyPosition)) Then
                 'A matched keysegement has been found.
                 If ndFirstChild.RepeatOk Then
                     PushNode()
@@ -462,18 +460,16 @@ Friend Class clsTreeD
         End If
         Dim ndFirstChild As clsNodeS = ndS.FirstNode
         'Get the 1st segment
-        If Not (ndFirstChild.SnodeType = clsNodeS.NodeSchema.SnodeSmaSegment And ndFirstChild.NodeId = ma(0)) Then
+        If Not (ndFirstChild.SnodeType = clsNodeS.NodeSchema.SnodeSmaSegment And ndFirstChild.NodeId = maElements(0)) Then
             'Since it it only looping, the 1st segment should be matched
             Return MatchCode.innoMatch
         End If
 
         'Find a matched schema node by matching segment key and schema node key
         Dim nKeyPosition As Integer
-        Dim nSegmentPosition As Integer
-        nSegmentPosition = ndS.KeySegmentPosition
         nKeyPosition = ndS.KeyDEPosition
         Do Until ndFirstChild Is Nothing
-            If MatchKey(ndFirstChild, ma(nKeyPosition)) Then
+            If MatchKey(ndFirstChild, maElements(nKeyPosition)) Then
                 Dim ndDocEntity As clsNodeD
 
                 'End segment does not hav L segment as a parnt. It is an entity.
@@ -575,8 +571,8 @@ Friend Class clsTreeD
     Private Sub BuildDnode(ByVal ndDocParent As clsNodeD, ByVal ndSchema As clsNodeS)
 
         Dim ndDocFamily As clsNodeD
-        ndDocFamily = New clsNodeD(clsNodeD.NodeDocType.DnodeSegment, ma(0))
-        ndDocFamily.DnodeValue = ma(0)
+        ndDocFamily = New clsNodeD(clsNodeD.NodeDocType.DnodeSegment, maElements(0))
+        ndDocFamily.DnodeValue = maElements(0)
         'Link doc node to schema node
         ndDocFamily.DnodeSchema = ndSchema
         ndDocParent.Nodes.Add(ndDocFamily)
@@ -624,7 +620,7 @@ Friend Class clsTreeD
         Dim ndDocFamily As clsNodeD
         ' "???" marks the segment as unmatched. Its tag is kept in DnodeValue.
         ndDocFamily = New clsNodeD(clsNodeD.NodeDocType.DnodeSegment, "???")
-        ndDocFamily.DnodeValue = ma(0)
+        ndDocFamily.DnodeValue = maElements(0)
         mndErrorRoot.Nodes.Add(ndDocFamily)
         ndDocFamily.ImageIndex = 6
         ndDocFamily.SelectedImageIndex = 6

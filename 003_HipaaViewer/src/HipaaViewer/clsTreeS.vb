@@ -330,7 +330,7 @@ Friend Class clsTreeS
             'Ignore a segment that is not a definition
         Else
             'Read the segment names in each segment library
-            nChildIndex = CShort(0)
+            nChildIndex = 0
 
             'First read in the standard definition file
             sDefFile = aSegment(0) & ".def"
@@ -342,14 +342,14 @@ Friend Class clsTreeS
                 Do While goSchema.DefFileAtEof(hFile) = False
                     sLine = goSchema.ReadLineFromDefFile(hFile)
                     If Len(sLine) > 0 And Not Left(sLine, 1) = ";" Then
-                        nChildIndex += CShort(1)
+                        nChildIndex += 1
                         ReDim Preserve aStandardSegs(nChildIndex)
                         aStandardSegs(nChildIndex) = sLine
                     End If
                 Loop
                 goSchema.CloseDefFile(hFile)
             End If
-            nChildIndex = CShort(0)
+            nChildIndex = 0
             sSpecialDefFile = msPrefix & "-" & aSegment(0) & ".def"
             hFile = goSchema.OpenDefFile(sSpecialDefFile)
             If hFile = 0 Then
@@ -359,7 +359,7 @@ Friend Class clsTreeS
                 Do While goSchema.DefFileAtEof(hFile) = False
                     sLine = goSchema.ReadLineFromDefFile(hFile)
                     If Len(sLine) > 0 And Not Left(sLine, 1) = ";" Then
-                        nChildIndex += CShort(1)
+                        nChildIndex += 1
                         ReDim Preserve aSpecialSegs(nChildIndex)
                         aSpecialSegs(nChildIndex) = sLine
                     End If
@@ -427,9 +427,7 @@ Friend Class clsTreeS
     '****************************************************************************************
     Public ReadOnly Property ErrorCode() As Integer
         Get
-            Dim nTemp As Integer
-            nTemp = mnError
-            Return (nTemp)
+            Return mnError
         End Get
     End Property
 
@@ -441,9 +439,7 @@ Friend Class clsTreeS
     '****************************************************************************************
     Public ReadOnly Property ErrorDescription() As String
         Get
-            Dim sTemp As String
-            sTemp = msError
-            Return (sTemp)
+            Return msError
         End Get
     End Property
 
