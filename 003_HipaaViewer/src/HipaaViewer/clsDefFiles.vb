@@ -113,7 +113,7 @@ Friend Class clsDefFiles
     ''' </summary>
     Public Sub GetEdiDefFiles(ByRef aFiles() As String)
 
-        Dim aList As DictionaryEntry
+        Dim oEntry As DictionaryEntry
         Dim oDef As clsDefFile
         Dim nCount As Integer = 0
 
@@ -121,8 +121,8 @@ Friend Class clsDefFiles
         aFiles(1) = ""
         If mbOpened = False Then Exit Sub
 
-        For Each aList In Me.moFiles
-            oDef = CType(aList.Value, clsDefFile)
+        For Each oEntry In Me.moFiles
+            oDef = CType(oEntry.Value, clsDefFile)
             If UCase(Left(oDef.sName, 3)) = "DOC" Then
                 nCount += 1
                 ReDim Preserve aFiles(nCount)
@@ -263,7 +263,7 @@ Friend Class clsDefFiles
                 ' A name with no "*" makes aName(1) fail. A repeated name makes Hashtable.Add
                 ' throw. Either way the catch returns False and the file is not opened.
                 sName = Me.ConvertString(2, 80)
-                aName = sName.Split(CChar("*"))
+                aName = sName.Split("*"c)
                 oDef.nOffset = ConvertInt32(114)
                 oDef.nSize = ConvertInt32(118)
                 oDef.sName = aName(0)
@@ -344,7 +344,7 @@ Friend Class clsDefFiles
 
         nValue = 0
         For nScan = 3 To 0 Step -1
-            nValue = CType(maBuffer(nOffset + nScan) + (nValue * 256), Integer)
+            nValue = maBuffer(nOffset + nScan) + (nValue * 256)
         Next
         Return nValue
     End Function
@@ -362,7 +362,7 @@ Friend Class clsDefFiles
     Private Sub DecodeBuffer(ByVal aBuffer() As Byte, ByVal nSize As Integer, ByVal nKey As Byte)
         Dim nScan As Integer
         For nScan = 0 To nSize - 1
-            aBuffer(nScan) = CByte(aBuffer(nScan) Xor nKey)
+            aBuffer(nScan) = aBuffer(nScan) Xor nKey
         Next
     End Sub
 #End Region

@@ -20,7 +20,7 @@ Namespace HipaaViewer
             Dim file As System.IO.FileStream
             Dim br As System.IO.BinaryReader
             Dim bOpen As Boolean
-            Dim c, nTest, ch As Char
+            Dim c, cTest, ch As Char
             Dim i, nRet, nSegEndPos As Integer
             Dim s, sTest, sTemp As String
 
@@ -58,25 +58,25 @@ Namespace HipaaViewer
                 Else
                     c = Char.ToUpper(c)
                 End If
-                nTest = Char.ToUpper(Chr(abBuffer(i + 1)))
+                cTest = Char.ToUpper(Chr(abBuffer(i + 1)))
                 sTest = Char.ToUpper(Chr(abBuffer(i + 2)))
                 Select Case c
                     Case "I"
                         ' ISAxD, x is the data element delimiter
-                        If (nTest <> "S") Or (sTest <> "A") Then
+                        If (cTest <> "S") Or (sTest <> "A") Then
                             Exit Try
                         End If
                         ' For ISA the delimiter is the fourth char, right after the letters ISA.
                         sDelimiter = Chr(abBuffer(i + 3))
                     Case "G"
                         ' GSx, x is the data element delimiter
-                        If nTest <> "S" Then
+                        If cTest <> "S" Then
                             Exit Try
                         End If
                         sDelimiter = sTest
                     Case "S"
                         ' STx, x is the data element delimiter
-                        If nTest <> "T" Then
+                        If cTest <> "T" Then
                             Exit Try
                         End If
                         sDelimiter = sTest

@@ -178,7 +178,7 @@ Public Class clsNodeS
                         msDescription = saFields(3)
                     End If
                 Case Else
-                    mnNodeSubtype = 0
+                    mnNodeSubtype = NodeSchemaSubType.SnodeUnknown
                     msNodeId = "???"
             End Select
             Me.ImageIndex = 2
@@ -228,10 +228,10 @@ Public Class clsNodeS
                     ' Example: "NM101*1*R*ID*2*3*Entity Code" gives the text "1 Entity Code".
                     Me.Text = saFields(1) & " " & Display()
                 End If
-                mnNodeSubtype = 0
+                mnNodeSubtype = NodeSchemaSubType.SnodeUnknown
             Else
                 mnNodeType = clsNodeS.NodeSchema.SnodeSmaUnknown
-                mnNodeSubtype = 0
+                mnNodeSubtype = NodeSchemaSubType.SnodeUnknown
             End If
         End If
 
@@ -316,7 +316,6 @@ Public Class clsNodeS
     Public Function FQN() As String
         Dim ndWork As clsNodeS
 
-        FQN = ""
         FQN = Index.ToString
         ndWork = Parent
         Do While Not ndWork Is Nothing

@@ -32,10 +32,10 @@ Public Class clsRegistry
     Private maColors(16) As Int32
     Private fntDoc As Font
     Private fntSchema As Font
-    Private mnDocNodeColor As Color
-    Private mnDocBackColor As Color
-    Private mnSmaNodeColor As Color
-    Private mnSmaBackColor As Color
+    Private moDocNodeColor As Color
+    Private moDocBackColor As Color
+    Private moSmaNodeColor As Color
+    Private moSmaBackColor As Color
     Private mtPosition As Point
     Private mtSize As Size
     Private mnDocWidth As Int32
@@ -44,7 +44,7 @@ Public Class clsRegistry
     Private mbExpandST As Boolean
     Public Sub New()
         Dim oReg As RegistryKey
-        Dim nUser As Int32
+        Dim nWhite As Int32
         Dim n As Int32
 
         ' Opened read-only here; Save reopens it writable.
@@ -62,14 +62,14 @@ Public Class clsRegistry
             fntSchema = New Font(DirectCast(oReg.GetValue(sconSmaFontFace), String), Single.Parse(DirectCast(oReg.GetValue(sconSmaFontSize), String)), CType(oReg.GetValue(sconSmaFontStyle), FontStyle))
             ' A colour missing under an existing key falls back to white, not to the SetDefault
             ' colours.
-            nUser = System.Drawing.Color.White.ToArgb.ToString
-            mnDocNodeColor = Color.FromArgb(oReg.GetValue(sconDocNodeColor, nUser))
-            mnDocBackColor = Color.FromArgb(oReg.GetValue(sconDocBackColor, nUser))
-            mnSmaNodeColor = Color.FromArgb(oReg.GetValue(sconSmaNodeColor, nUser))
-            mnSmaBackColor = Color.FromArgb(oReg.GetValue(sconSmaBackColor, nUser))
+            nWhite = System.Drawing.Color.White.ToArgb
+            moDocNodeColor = Color.FromArgb(oReg.GetValue(sconDocNodeColor, nWhite))
+            moDocBackColor = Color.FromArgb(oReg.GetValue(sconDocBackColor, nWhite))
+            moSmaNodeColor = Color.FromArgb(oReg.GetValue(sconSmaNodeColor, nWhite))
+            moSmaBackColor = Color.FromArgb(oReg.GetValue(sconSmaBackColor, nWhite))
             ' Only 16 custom colours are read, indices 0 to 15.
             For n = 0 To 15
-                maColors(n) = oReg.GetValue(sconCustomColor & n, nUser)
+                maColors(n) = oReg.GetValue(sconCustomColor & n, nWhite)
             Next
             ' Missing expand settings default to expanded.
             mbExpandISA = oReg.GetValue(sconExpandISA, True)
@@ -104,10 +104,10 @@ Public Class clsRegistry
         oRegKey.SetValue(sconSmaFontFace, fntSchema.Name)
         oRegKey.SetValue(sconSmaFontSize, fntSchema.SizeInPoints.ToString)
         oRegKey.SetValue(sconSmaFontStyle, CInt(fntSchema.Style))
-        oRegKey.SetValue(sconDocNodeColor, mnDocNodeColor.ToArgb)
-        oRegKey.SetValue(sconDocBackColor, mnDocBackColor.ToArgb)
-        oRegKey.SetValue(sconSmaNodeColor, mnSmaNodeColor.ToArgb)
-        oRegKey.SetValue(sconSmaBackColor, mnSmaBackColor.ToArgb)
+        oRegKey.SetValue(sconDocNodeColor, moDocNodeColor.ToArgb)
+        oRegKey.SetValue(sconDocBackColor, moDocBackColor.ToArgb)
+        oRegKey.SetValue(sconSmaNodeColor, moSmaNodeColor.ToArgb)
+        oRegKey.SetValue(sconSmaBackColor, moSmaBackColor.ToArgb)
         ' Writes indices 0 to 15, so the array set by SaveColorDialog must hold at least 16
         ' entries.
         For n = 0 To 15
@@ -155,34 +155,34 @@ Public Class clsRegistry
     End Property
     Public Property DocNodeColor() As Color
         Get
-            DocNodeColor = mnDocNodeColor
+            DocNodeColor = moDocNodeColor
         End Get
         Set(ByVal Value As Color)
-            mnDocNodeColor = Value
+            moDocNodeColor = Value
         End Set
     End Property
     Public Property DocBackcolor() As Color
         Get
-            DocBackcolor = mnDocBackColor
+            DocBackcolor = moDocBackColor
         End Get
         Set(ByVal Value As Color)
-            mnDocBackColor = Value
+            moDocBackColor = Value
         End Set
     End Property
     Public Property SchemaNodeColor() As Color
         Get
-            SchemaNodeColor = mnSmaNodeColor
+            SchemaNodeColor = moSmaNodeColor
         End Get
         Set(ByVal Value As Color)
-            mnSmaNodeColor = Value
+            moSmaNodeColor = Value
         End Set
     End Property
     Public Property SchemaBackColor() As Color
         Get
-            SchemaBackColor = mnSmaBackColor
+            SchemaBackColor = moSmaBackColor
         End Get
         Set(ByVal Value As Color)
-            mnSmaBackColor = Value
+            moSmaBackColor = Value
         End Set
     End Property
     Public Property Location() As Point
@@ -239,10 +239,10 @@ Public Class clsRegistry
         mnDocWidth = 400
         fntDoc = New Font("MS Sans Serif", 8, FontStyle.Regular)
         fntSchema = New Font("MS Sans Serif", 8, FontStyle.Regular)
-        mnDocNodeColor = Color.GreenYellow
-        mnDocBackColor = Color.White
-        mnSmaNodeColor = Color.Yellow
-        mnSmaBackColor = Color.White
+        moDocNodeColor = Color.GreenYellow
+        moDocBackColor = Color.White
+        moSmaNodeColor = Color.Yellow
+        moSmaBackColor = Color.White
         For n = 0 To 15
             maColors(n) = System.Drawing.Color.White.ToArgb
         Next

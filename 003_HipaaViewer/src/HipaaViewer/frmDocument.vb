@@ -267,12 +267,9 @@ Public Class frmDocument
 			Return
 		End If
 
-		Dim ins As clsNodeS.NodeSchema = clsNodeS.NodeSchema.SnodeSmaSegment
-
-
 		' Only segment nodes list their element definitions. For any other node the list stays
 		' empty.
-		If ndS.SnodeType <> ins Then
+		If ndS.SnodeType <> clsNodeS.NodeSchema.SnodeSmaSegment Then
 			Return
 		End If
 

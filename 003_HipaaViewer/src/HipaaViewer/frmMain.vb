@@ -60,7 +60,7 @@ Public Class frmMain
             MsgBox("Current session expired.  Please exit this program.", MsgBoxStyle.OKOnly Or MsgBoxStyle.Exclamation)
             Exit Sub
         End If
-        Call Me.DoFileOpen2()
+        Call Me.DoFileOpenSame()
     End Sub
 
     ''' <summary>
@@ -123,7 +123,7 @@ Public Class frmMain
         End If
     End Sub
 
-    Private Sub DoFileOpen2()
+    Private Sub DoFileOpenSame()
         Dim sEdi As String
         If Me.ActiveMdiChild Is Nothing Then
             MsgBox("There is no schema file opened.", MsgBoxStyle.OKOnly Or MsgBoxStyle.Information)
@@ -223,7 +223,7 @@ Public Class frmMain
     ''' <summary>
     ''' Only the active document is refreshed. Other open windows keep their old display settings.
     ''' </summary>
-    Private Sub msOptions_Apply() Handles moOptions.Apply
+    Private Sub moOptions_Apply() Handles moOptions.Apply
         If Me.ActiveMdiChild Is Nothing Then
             Exit Sub
         End If

@@ -170,17 +170,17 @@ Public Class frmOptions
     End Sub
     Private Sub PopulateSelimiter(ByRef cbo As ComboBox)
         Dim iCount As Integer
-        Dim cItem As String
+        Dim sItem As String
         For iCount = 1 To Len(sSelimiterS)
-            cItem = Mid(sSelimiterS, iCount, 1)
-            If cItem = "1" Then
-                cItem = "CR"
-            ElseIf cItem = "2" Then
-                cItem = "LF"
-            ElseIf cItem = "3" Then
-                cItem = "CR+LF"
+            sItem = Mid(sSelimiterS, iCount, 1)
+            If sItem = "1" Then
+                sItem = "CR"
+            ElseIf sItem = "2" Then
+                sItem = "LF"
+            ElseIf sItem = "3" Then
+                sItem = "CR+LF"
             End If
-            cbo.Items.Add(cItem)
+            cbo.Items.Add(sItem)
         Next iCount
         ' The stored segment separator may be a code digit, so it is mapped to the same label the
         ' list uses. The default "~" falls to Case Else and shows as is.
