@@ -177,7 +177,8 @@ Friend Class clsTreeD
 
         'Parse a segment and find coresponding schema node.
         msSegment = sSegment
-        ' maElements(0) is the segment tag. With "*" as delimiter, "NM1*IL*1" gives maElements = {"NM1","IL","1"}.
+        ' maElements(0) is the segment tag. With "*" as delimiter, "NM1*IL*1" gives
+        ' maElements = {"NM1","IL","1"}.
         maElements = Split(Trim(sSegment), msDelimiter)
 
         If maElements(0) = "HL" Then
